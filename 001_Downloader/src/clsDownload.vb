@@ -56,7 +56,7 @@ Public Class clsDownload
             End Try
         Else
             dlFile.Close()
-            p_CallOnChange(p_CallData, UpdateProgressStatusType.download_cancelled, 0, Nothing)
+            p_CallOnChange(p_CallData, UpdateProgressStatusType.DownloadCancelled, 0, Nothing)
         End If
     End Sub
 
@@ -125,7 +125,7 @@ Public Class clsDownload
                     Dim percent As Integer = CInt(currentSize / sizeOfData * 100)
                     progress = New dlProgressChanged(percent, currentSize, sizeOfData, speed)
                     If Not paused Then
-                        p_CallOnChange(p_CallData, UpdateProgressStatusType.download_progress, percent, progress)
+                        p_CallOnChange(p_CallData, UpdateProgressStatusType.Downloading, percent, progress)
                     End If
                 End If
             End While
@@ -151,12 +151,12 @@ Public Class clsDownload
             Else
                 If dlFile IsNot Nothing Then dlFile.Close()
                 If userCancel Then
-                    p_CallOnChange(p_CallData, UpdateProgressStatusType.download_cancelled, 0, Nothing)
+                    p_CallOnChange(p_CallData, UpdateProgressStatusType.DownloadCancelled, 0, Nothing)
                 Else
                     If completed Then
-                        p_CallOnChange(p_CallData, UpdateProgressStatusType.donwload_completed, 0, Nothing)
+                        p_CallOnChange(p_CallData, UpdateProgressStatusType.DownloadComplete, 0, Nothing)
                     Else
-                        p_CallOnChange(p_CallData, UpdateProgressStatusType.download_error, 0, Nothing)
+                        p_CallOnChange(p_CallData, UpdateProgressStatusType.DownloadError, 0, Nothing)
                     End If
                 End If
             End If

@@ -105,6 +105,8 @@ Public Module PluginBase
         DownloadCancelled = 7
         EncodeCancelled = 8
         NoThumbnail = 9
+        ThumbComplete = 10
+        ThumbNotFound = 11
     End Enum
 #End Region
 

@@ -247,7 +247,7 @@ Public Class clsEncoder
                 lastProgress = newValue
             End If
 
-            p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.Update, newValue, Nothing)
+            p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.Encoding, newValue, Nothing)
         End If
 
     End Sub
@@ -260,7 +260,7 @@ Public Class clsEncoder
         ' retried.
         If userCancel = True Then
             Log("Encode cancelled")
-            p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.cancelled, 0, e)
+            p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.EncodeCancelled, 0, e)
             Exit Sub
         End If
         ' Failure is judged only by a missing or empty temp file, not by exit code.
@@ -284,13 +284,13 @@ Public Class clsEncoder
                 gTempFile = gToFile & "step"
                 EncodeGeneral(gFromFile, gTempFile, gTitle, gFormat)
             Else
-                p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.[error], 0, e)
+                p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.EncodeError, 0, e)
             End If
         Else
             If curEncoder = UsingEncoder.stepEncodeMencoder Then
                 If currentProfile.stepFfMpegArgs = "" Then
                     System.IO.File.Move(gTempFile, gToFile)
-                    p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.complete, 0, e)
+                    p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.EncodeComplete, 0, e)
                 Else
                     Log("Encoder : Step1, Mencoder is complete")
                     ' The second step reads the intermediate and writes the final file.
@@ -298,7 +298,7 @@ Public Class clsEncoder
                     EncodeGeneral(gTempFile, gToFile, gTitle, gFormat)
                 End If
             Else
-                p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.complete, 0, e)
+                p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.EncodeComplete, 0, e)
             End If
         End If
     End Sub

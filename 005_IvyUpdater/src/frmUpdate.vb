@@ -24,7 +24,7 @@ Public Class frmUpdate
                 ' archive is gone; DoEvents keeps the wait window painting between tries.
                 While done = False And count < 20 And File.Exists(zipFile)
                     Try
-                        z.ExtractZip(zipFile, Application.StartupPath, ICSharpCode.SharpZipLib.Zip.FastZip.Overwrite.Always, Nothing, "", "")
+                        z.ExtractZip(zipFile, Application.StartupPath, ICSharpCode.SharpZipLib.Zip.FastZip.Overwrite.Always, Nothing, "", "", False)
                         done = True
                     Catch ex As Exception
                     Finally

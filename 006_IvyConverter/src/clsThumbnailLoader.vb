@@ -32,9 +32,9 @@ Public Class clsThumbnailLoader
             Client.DownloadFile(gDownloadFrom, gDownloadTo)
             ' The callback runs on the download thread and fires exactly once, with either
             ' Complete and 100 or Errored and 0.
-            p_CallOnChange.Invoke(p_CallData, UpdateProgressStatusType.Complete, 100, Nothing)
+            p_CallOnChange.Invoke(p_CallData, UpdateProgressStatusType.ThumbComplete, 100, Nothing)
         Catch ex As Exception
-            p_CallOnChange.Invoke(p_CallData, UpdateProgressStatusType.Errored, 0, Nothing)
+            p_CallOnChange.Invoke(p_CallData, UpdateProgressStatusType.ThumbNotFound, 0, Nothing)
         End Try
     End Sub
 

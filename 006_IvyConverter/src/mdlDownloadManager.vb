@@ -28,7 +28,7 @@ Public Module mdlDownloadManager
                 Case PluginBase.PluginBase.UpdateProgressStatusType.ThumbComplete
                     mdlQueues.DownloadThumbComplete(vItem, e)
                     ' Only ThumbComplete and ThumbNotFound tell the queue the thumbnail step is
-                    ' over. ThumbUnavailable only sets an image, and any other status does
+                    ' over. NoThumbnail only sets an image, and any other status does
                     ' nothing.
                     mdlListFunctions.listAddThumbnail(vItem.UniqueID, GetThumbnailPath(vItem))
                     Exit Sub
@@ -36,7 +36,7 @@ Public Module mdlDownloadManager
                     mdlQueues.DownloadThumbComplete(vItem, e)
                     mdlListFunctions.listAddThumbnail(vItem.UniqueID, IO.Path.Combine(mdlPublic.GetImagesFolder, "list-error.png"))
                     Exit Sub
-                Case PluginBase.PluginBase.UpdateProgressStatusType.ThumbUnavailable
+                Case PluginBase.PluginBase.UpdateProgressStatusType.NoThumbnail
                     mdlListFunctions.listAddThumbnail(vItem.UniqueID, IO.Path.Combine(mdlPublic.GetImagesFolder, "list-notfound.png"))
                     Exit Sub
             End Select

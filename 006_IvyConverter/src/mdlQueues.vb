@@ -131,10 +131,10 @@ Public Module mdlQueues
                 k.downloadItem.CancelDownload()
             ElseIf DownloadQueue.Contains(vItem.UniqueID) Then
                 DownloadQueue.Remove(vItem.UniqueID)
-                mdlDownloadManager.UpdateProgress(vItem, UpdateProgressStatusType.Dequeued, 0, Nothing)
+                mdlDownloadManager.UpdateProgress(vItem, UpdateProgressStatusType.DownloadCancelled, 0, Nothing)
             ElseIf EncodeQueue.Contains(vItem.UniqueID) Then
                 EncodeQueue.Remove(vItem.UniqueID)
-                mdlDownloadManager.UpdateProgress(vItem, UpdateProgressStatusType.EncodeDequeued, 0, Nothing)
+                mdlDownloadManager.UpdateProgress(vItem, UpdateProgressStatusType.EncodeCancelled, 0, Nothing)
             ElseIf curEncodes.Contains(vItem.UniqueID) Then
                 Dim k As curEncodeType = curEncodes(vItem.UniqueID)
                 k.encodeItem.CloseProcess()
@@ -186,7 +186,7 @@ Public Module mdlQueues
                 ' Always removes index 1, because removing an entry shifts the ones after it down.
                 While ThumbQueue.Count <> 0
                     Dim k As GenQueueItemType = ThumbQueue(1)
-                    k.UpdateProgress.Invoke(k.vItem, UpdateProgressStatusType.Error, 0, Nothing)
+                    k.UpdateProgress.Invoke(k.vItem, UpdateProgressStatusType.ThumbNotFound, 0, Nothing)
                     ThumbQueue.Remove(1)
                 End While
             Else
@@ -237,7 +237,7 @@ Public Module mdlQueues
                 k.UpdateProgress = UpdateProgress
                 ThumbQueue.Add(k)
             Else
-                UpdateProgress.Invoke(vItems(i), UpdateProgressStatusType.Ready, 0, Nothing)
+                UpdateProgress.Invoke(vItems(i), UpdateProgressStatusType.NoThumbnail, 0, Nothing)
             End If
         Next
         CheckQueue(QueueItemType.Thumbnail)
@@ -316,7 +316,7 @@ Public Module mdlQueues
             ' path, so a partly written file is never seen by the check above.
             Getter.StartToFile(mdlDownloadManager.GetThumbnailPath(qItem.vItem, True))
         Else
-            qItem.UpdateProgress.Invoke(qItem.vItem, UpdateProgressStatusType.Downloaded, 0, Nothing)
+            qItem.UpdateProgress.Invoke(qItem.vItem, UpdateProgressStatusType.ThumbComplete, 0, Nothing)
         End If
     End Sub
     Private Sub StartTopDownload()
