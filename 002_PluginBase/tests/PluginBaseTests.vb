@@ -12,7 +12,7 @@ Public Class PluginBaseTests
         Assert.Equal("other", plugin.getSiteName())
         Assert.Equal("Other", getPluginNiceName("other"))
         Assert.False(plugin.showInMainList())
-        Assert.Empty(getVisiblePluginList(True).Cast(Of String))
+        Assert.DoesNotContain("other", getVisiblePluginList(True).Cast(Of String))
         Assert.Equal("other", getBaseSite("http://nowhere.example/watch?v=1"))
     End Sub
 

@@ -220,6 +220,21 @@ Public Class Preview
         Call sendCommand("seek +5 0")
     End Sub
 
+    ''' <summary>The volume of the player in slave mode: mplayer's volume runs from 0 to 100.</summary>
+    Private p_volume As Integer = 100
+    Function GetVolumeLimit(ByVal minimum As Boolean) As Integer
+        Return If(minimum, 0, 100)
+    End Function
+
+    Function GetVolume() As Integer
+        Return p_volume
+    End Function
+
+    Sub SetVolume(ByVal value As Integer)
+        p_volume = value
+        Call sendCommand("volume " & value & " 1")
+    End Sub
+
     Private Sub volBar_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles volBar.Scroll
         SetVolume(volBar.Value)
     End Sub

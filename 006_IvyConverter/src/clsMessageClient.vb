@@ -15,7 +15,7 @@ Public Class clsMessageClient
             Dim networkStream As NetworkStream = client.GetStream
             If networkStream.CanWrite And networkStream.CanRead Then
                 ' ASCII matches the server's decoding; characters outside ASCII are sent as '?'.
-                Dim sendbytes As Byte() = Encoding.ASCII.GetBytes(Msg)
+                Dim sendbytes As Byte() = System.Text.Encoding.ASCII.GetBytes(Msg)
                 networkStream.Write(sendbytes, 0, sendbytes.Length)
                 SendMessage = True
             Else

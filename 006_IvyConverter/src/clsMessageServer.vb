@@ -71,7 +71,7 @@ Public Class clsMessageServer
                     Dim bytes As Byte() = New [Byte](client.ReceiveBufferSize) {}
                     stream.Read(bytes, 0, CInt(client.ReceiveBufferSize))
                     'strip null characters
-                    Dim Msg As String = Encoding.ASCII.GetString(bytes)
+                    Dim Msg As String = System.Text.Encoding.ASCII.GetString(bytes)
                     ' The unused tail of the buffer is still zero bytes; removing them keeps it
                     ' out of the message.
                     Msg = Msg.Replace(Chr(0), "")

@@ -59,6 +59,100 @@ Public Module mdlDownloadManager
 
     End Sub
 
+    ''' <summary>
+    ''' Starts an item: records it in curDlList (IsInQueue), adds its downloads row and queues it: the download of
+    ''' url, or, without a url (a local file, a DVD title, a restored encode), its encode with profile (the current
+    ''' profile when none is given).
+    ''' </summary>
+    Public Sub StartItem(ByVal vItem As PluginBase.PluginBase.videoItem, ByVal url As String, Optional ByVal profile As String = Nothing)
+        If IsInQueue(vItem) Then Exit Sub
+        curDlList.Add(vItem, vItem.UniqueID)
+        mdlDownloadListFunctions.downloadListAdd(vItem, vItem.UniqueID, vItem.name, vItem.parentSiteNice)
+        If url = "" Then
+            mdlListFunctions.listChangeAction(vItem.UniqueID, EncodeQueued)
+            mdlDownloadListFunctions.downloadListChangeStatus(vItem.UniqueID, EncodeQueued)
+            mdlQueues.AddEncodeToQueue(AddressOf UpdateProgress, vItem, If(profile, ProjectSettings.Settings.EncoderProfile))
+        Else
+            mdlListFunctions.listChangeAction(vItem.UniqueID, DownloadQueued)
+            mdlDownloadListFunctions.downloadListChangeStatus(vItem.UniqueID, DownloadQueued)
+            mdlQueues.AddDownloadToQueue(url, AddressOf UpdateProgress, vItem)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Queues a DVD title's encode with the chosen profile. The source is the title as mencoder takes it; the audio
+    ''' track and drive follow as mencoder options, closing and reopening the quotes that the profiles put around
+    ''' the input. A quick test encodes only the start (format "dvdquick").
+    ''' </summary>
+    Public Sub AddDVD(ByVal name As String, ByVal title As Integer, ByVal profile As String, ByVal drive As String, ByVal audioId As String, ByVal quickTest As Boolean)
+        Dim vItem As New PluginBase.PluginBase.videoItem
+        vItem.name = If(name = "", "DVD", name) & " - Title " & title
+        vItem.id = vItem.name & " " & Now.Ticks
+        vItem.parentSite = "dvd"
+        vItem.parentSiteNice = "DVD"
+        vItem.source = "dvd://" & title
+        If audioId <> "" Or (drive <> "" And drive <> "Auto Detect") Then
+            vItem.source &= """"
+            If audioId <> "" Then vItem.source &= " -aid " & audioId
+            If drive <> "" And drive <> "Auto Detect" Then vItem.source &= " -dvd-device " & drive.Substring(0, 1) & ":"
+            vItem.source &= " """
+        End If
+        vItem.format = If(quickTest, "dvdquick", "dvd")
+        StartItem(vItem, "", profile)
+    End Sub
+
+    ''' <summary>
+    ''' The progress callback of downloads and encodes (they call it from their worker threads): the work is done on
+    ''' the UI thread. It moves an item from its download to its encode and, once encoded, to the output step.
+    ''' </summary>
+    Public Sub UpdateProgress(ByVal vItem As PluginBase.PluginBase.videoItem, ByVal status As PluginBase.PluginBase.UpdateProgressStatusType, ByVal progress As Integer, ByVal e As System.EventArgs)
+        If CurClientForm IsNot Nothing AndAlso CurClientForm.InvokeRequired Then
+            CurClientForm.BeginInvoke(New PluginBase.PluginBase.UpdateProgressDelegate(AddressOf UpdateProgress), vItem, status, progress, e)
+            Exit Sub
+        End If
+        Dim uid As String = vItem.UniqueID
+        Try
+            Select Case status
+                Case PluginBase.PluginBase.UpdateProgressStatusType.Downloading
+                    Dim p As Downloader.clsDownload.dlProgressChanged = CType(e, Downloader.clsDownload.dlProgressChanged)
+                    mdlListFunctions.listUpdateProgress(uid, Downloading, p.percentage, CStr(p.ReceivedSize), CStr(p.totalSize), p.speed)
+                    mdlDownloadListFunctions.downloadListUpdateProgess(uid, p.percentage, p.speed)
+                    mdlDownloadListFunctions.downloadListUpdateSize(uid, CInt(p.ReceivedSize), CInt(p.totalSize))
+                    If mdlQueues.IsDownloading(vItem) And Not mdlQueues.IsDownloadPaused(vItem) Then mdlDownloadListFunctions.downloadListChangeStatus(uid, Downloading)
+                Case PluginBase.PluginBase.UpdateProgressStatusType.DownloadComplete
+                    mdlQueues.DownloadFileComplete(vItem, e)
+                    mdlListFunctions.listChangeAction(uid, EncodeQueued)
+                    mdlDownloadListFunctions.downloadListChangeStatus(uid, EncodeQueued)
+                    mdlQueues.AddEncodeToQueue(AddressOf UpdateProgress, vItem, ProjectSettings.Settings.EncoderProfile)
+                Case PluginBase.PluginBase.UpdateProgressStatusType.Encoding
+                    mdlListFunctions.listUpdateProgress(uid, Encoding, progress)
+                    mdlDownloadListFunctions.downloadListUpdateProgess(uid, progress, 0)
+                    mdlDownloadListFunctions.downloadListChangeStatus(uid, Encoding)
+                Case PluginBase.PluginBase.UpdateProgressStatusType.EncodeComplete
+                    mdlQueues.EncodeComplete(vItem)
+                    mdlQueues.RemoveDownloadFile(vItem)
+                    CheckDownloadedFileTasks(vItem)
+                    RemoveInQueue(vItem)
+                    mdlListFunctions.listCompleteProgress(uid)
+                    mdlDownloadListFunctions.downloadListComplete(uid)
+                Case PluginBase.PluginBase.UpdateProgressStatusType.DownloadError, PluginBase.PluginBase.UpdateProgressStatusType.DownloadCancelled
+                    mdlQueues.DownloadFileComplete(vItem, e)
+                    RemoveInQueue(vItem)
+                    Dim text As String = If(status = PluginBase.PluginBase.UpdateProgressStatusType.DownloadError, DownloadError, Cancelled)
+                    mdlListFunctions.listError(uid, text)
+                    mdlDownloadListFunctions.downloadListChangeStatus(uid, text)
+                Case PluginBase.PluginBase.UpdateProgressStatusType.EncodeError, PluginBase.PluginBase.UpdateProgressStatusType.EncodeCancelled
+                    mdlQueues.EncodeComplete(vItem)
+                    RemoveInQueue(vItem)
+                    Dim text As String = If(status = PluginBase.PluginBase.UpdateProgressStatusType.EncodeError, EncodeError, Cancelled)
+                    mdlListFunctions.listError(uid, text)
+                    mdlDownloadListFunctions.downloadListChangeStatus(uid, text)
+            End Select
+        Catch ex As Exception
+            mdlLog.Log("UpdateProgress error : " & ex.ToString)
+        End Try
+    End Sub
+
 #Region "B : Check / Add : vitem "
 
     Public Function IsLocalFile(ByVal vItem As PluginBase.PluginBase.videoItem) As Boolean

@@ -70,11 +70,11 @@ Module mdlLibrary
     Private currentList As ArrayList = New ArrayList
 
     Public Function GetLibraryFolder() As String
-        Return IO.Path.Combine(GetAppPath, "Library")
+        Return IO.Path.Combine(GetAppPath, "library")
     End Function
 
     Public Function GetLibraryThumbsFolder() As String
-        Return IO.Path.Combine(GetLibraryFolder, "Thumbs")
+        Return IO.Path.Combine(GetLibraryFolder, "thumbs")
     End Function
 
     '////////////////////////////////////////////////////////////////////////

@@ -274,6 +274,27 @@ Module mdlListFunctions
         Return ret
     End Function
 
+    ''' <summary>
+    ''' Queues the list's thumbnails in mdlQueues' thumbnail queue; each result reaches UpdateThumbnail on the UI
+    ''' thread. Thumbnails still waiting from an earlier list are dropped when the list starts over.
+    ''' </summary>
+    Public Sub StartThumbnails(ByVal vList As PluginBase.PluginBase.videoListItem)
+        If vList.clearExisting Then mdlQueues.clearThumbnailQueue(False)
+        Dim vItems As New List(Of PluginBase.PluginBase.videoItem)
+        For Each vItem As PluginBase.PluginBase.videoItem In vList.videos
+            vItems.Add(vItem)
+        Next
+        mdlQueues.AddThumbnailsToQueue(AddressOf ThumbnailUpdate, vItems.ToArray())
+    End Sub
+
+    Private Sub ThumbnailUpdate(ByVal vItem As PluginBase.PluginBase.videoItem, ByVal status As PluginBase.PluginBase.UpdateProgressStatusType, ByVal progress As Integer, ByVal e As System.EventArgs)
+        If CurClientForm.InvokeRequired Then
+            CurClientForm.BeginInvoke(New PluginBase.PluginBase.UpdateProgressDelegate(AddressOf mdlDownloadManager.UpdateThumbnail), vItem, status, progress, e)
+        Else
+            mdlDownloadManager.UpdateThumbnail(vItem, status, progress, e)
+        End If
+    End Sub
+
     Public Sub listAddThumbnail(ByVal uniqueID As String, ByVal thumbFilename As String)
         Dim itemID As Integer = internalFindItemID(uniqueID)
         If itemID = -1 Then

@@ -3,6 +3,7 @@ Imports System.IO
 Module mdlPublic
     Public Const UpdateURL As String = "http://updates.example/site/uploads/Ivy/getUpdates.php?user=[USER]&machineID=[MACHID]&key=[KEY]&ver=[VERSION]"
     Public Const NewKeyURL As String = "http://updates.example/site/uploads/Ivy/getDemoKey.php?machineID=[MACHID]&ver=[VERSION]"
+    Public Const HelpURL As String = "http://www.vendor.example/site/pmwiki.php?n=Ivy.Help"
     Public Const CheckKeyURL As String = "http://updates.example/site/uploads/Ivy/isValidKey.php?user=[USER]&machineID=[MACHID]&key=[KEY]&ver=[VERSION]"
     ''' <summary>
     ''' Runs the tool check before creating any folders. Application.Exit in checkForFfmpeg does not
@@ -49,7 +50,7 @@ Module mdlPublic
         End If
     End Sub
     Public Function GetImagesFolder()
-        Return Path.Combine(Application.StartupPath, "Images")
+        Return Path.Combine(Application.StartupPath, "images")
     End Function
     Public Function GetDefaultVideosFolder() As String
         Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Videos")
