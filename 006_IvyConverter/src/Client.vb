@@ -226,7 +226,12 @@ Public Class Client
 
     Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBrowse.Click
         For Each vItem As PluginBase.PluginBase.videoItem In listGetSelected()
-            Process.Start(getPlugin(vItem.parentSite).getURLForItem(vItem.id))
+            Dim url As String = getPlugin(vItem.parentSite).getURLForItem(vItem.id)
+            Try
+                Process.Start(url)
+            Catch ex As Exception
+                Log("Browse " & url & " : " & ex.Message)
+            End Try
         Next
     End Sub
 

@@ -78,10 +78,10 @@ Module mdlPublic
         Return Path.Combine(Application.StartupPath, "Temp")
     End Function
     Public Function GetTempVideosFolder()
-        Return Path.Combine(Application.StartupPath, "Temp\Videos")
+        Return Path.Combine(GetTempFolder(), "Videos")
     End Function
     Public Function GetTempThumbFolder()
-        Return Path.Combine(Application.StartupPath, "Temp\Thumbnails")
+        Return Path.Combine(GetTempFolder(), "Thumbnails")
     End Function
     'Logging
     Private Const LogFile As String = "vc.log"
@@ -105,9 +105,12 @@ Module mdlPublic
     ''' "[14:03:07.1234567]".
     ''' </summary>
     Public Sub LogL(ByVal Line As String)
-        Dim Writer As New StreamWriter(fullFile, True)
-        Writer.WriteLine("[" & Now.TimeOfDay.ToString & "]" & Line)
-        Writer.Close()
+        ' Downloads, encodes and thumbnails log from their own threads: one line at a time.
+        SyncLock LogFile
+            Dim Writer As New StreamWriter(fullFile, True)
+            Writer.WriteLine("[" & Now.TimeOfDay.ToString & "]" & Line)
+            Writer.Close()
+        End SyncLock
     End Sub
 
 

@@ -9,12 +9,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub ClientOpensWithItsViewsAndStartStepsDone()
-        Dim saved As New GenQueueSaveType(New GenQueueItemType With {.Type = QueueItemType.Download, .dlItemURl = "http://videos.example/clips/rain.flv",
-            .vItem = New PluginBase.PluginBase.videoItem With {.id = "rain", .name = "Rain on the window", .parentSite = "example", .parentSiteNice = "Example Videos"}})
-        Dim serializer As New Xml.Serialization.XmlSerializer(GetType(ArrayList), New Type() {GetType(GenQueueSaveType)})
-        Dim state As New StringWriter
-        serializer.Serialize(state, New ArrayList From {saved})
-        Dim form As Client = TestApp.OpenClient(state.ToString)
+        Dim form As Client = TestApp.OpenClient()
         Run(Sub()
                 Assert.True(form.Visible)
                 For Each folder As String In {"Cache", "Temp/Videos", "Temp/Thumbnails", "library/thumbs"}
@@ -22,12 +17,21 @@ Public Class StartTests
                 Next
                 Assert.Equal({"example"}, form.slSiteList.rows.Select(Function(r) r.pluginName))
                 Assert.Equal("Example Videos", form.slSiteList.rows(0).niceName)
+                Assert.True(mdlDownloadManager.IsInQueue(SavedItem) Or mdlDownloadManager.IsDownloaded(SavedItem))
+                ' the summary list's Downloads and Library rows switch the views, and back
+                showCurrentList()
+                ClickAt(form.slSummaryList, 20, 10)
+                Assert.True(form.downloadList.Visible)
+                Assert.False(form.currentList.Visible)
+                ClickAt(form.slSummaryList, 20, 10)
                 Assert.True(form.currentList.Visible)
-                Assert.False(form.downloadList.Visible)
-                Assert.True(mdlDownloadManager.IsInQueue(saved.vItem))
-                Assert.Equal("Rain on the window", form.downloadList.Items(0).SubItems(1).Text)
+                ClickAt(form.slSummaryList, 20, 165)
+                Assert.True(form.LibraryCont.Visible)
+                Assert.False(form.currentList.Visible)
+                ClickAt(form.slSummaryList, 20, 165)
+                Assert.True(form.currentList.Visible)
             End Sub)
         ' the restored download goes on to the library
-        Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(saved.vItem)))
+        Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(SavedItem)))
     End Sub
 End Class

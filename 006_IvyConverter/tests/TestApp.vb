@@ -9,6 +9,45 @@ Public Module TestApp
     Private uiThread As Thread
     Private marshal As Control
     Friend web As Process
+    Private standInProxy As WebProxy
+
+    ''' <summary>
+    ''' A slow copy of the stand-in site (for pausing and cancelling a running download): a LocalWeb serving the site's
+    ''' pages and clips with a delay, as every request's proxy until it is disposed.
+    ''' </summary>
+    Public Function SlowSite() As LocalWeb
+        Dim slow As New LocalWeb With {.Delay = 600}
+        Dim site As String = Path.Combine(AppDir, "www", "videos.example")
+        For Each file As String In Directory.GetFiles(site, "*", SearchOption.AllDirectories)
+            slow.Pages("http://videos.example/" & file.Substring(site.Length + 1).Replace("\\", "/")) = IO.File.ReadAllBytes(file)
+        Next
+        Return slow
+    End Function
+
+    Public Sub UseStandIn()
+        WebRequest.DefaultWebProxy = standInProxy
+    End Sub
+
+    Public Function Row(ByVal list As GlacialComponents.Controls.GlacialList, ByVal name As String) As GlacialComponents.Controls.GLItem
+        Return list.Items.Cast(Of GlacialComponents.Controls.GLItem).FirstOrDefault(Function(r) CType(r.Tag, PluginBase.PluginBase.videoItem).name = name)
+    End Function
+
+    Public Function Status(ByVal name As String) As String
+        Dim r As GlacialComponents.Controls.GLItem = Row(mdlPublic.CurClientForm.downloadList, name)
+        Return If(r Is Nothing, Nothing, r.SubItems(6).Text)
+    End Function
+
+    Public Function Item(ByVal name As String) As PluginBase.PluginBase.videoItem
+        Return CType(Row(mdlPublic.CurClientForm.currentList, name).Tag, PluginBase.PluginBase.videoItem)
+    End Function
+
+    ''' <summary>Selects the named rows of the video list and clicks the button.</summary>
+    Public Sub ClickFor(ByVal button As Button, ByVal ParamArray names() As String)
+        Dim list As GlacialComponents.Controls.GlacialList = mdlPublic.CurClientForm.currentList
+        Dim rows As List(Of GlacialComponents.Controls.GLItem) = list.Items.Cast(Of GlacialComponents.Controls.GLItem).ToList()
+        SelectRows(list, names.Select(Function(n) rows.IndexOf(Row(list, n))).ToArray())
+        button.PerformClick()
+    End Sub
 
     ''' <summary>Starts the web stand-in and the UI thread, once.</summary>
     Public Sub Start()
@@ -18,7 +57,8 @@ Public Module TestApp
         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
         web = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDir, "stubs", "WebStandIn.exe") & """ " & port & " """ & Path.Combine(AppDir, "www") & """") With {.UseShellExecute = False})
-        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port)
+        standInProxy = New WebProxy("http://127.0.0.1:" & port)
+        WebRequest.DefaultWebProxy = standInProxy
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
         For i As Integer = 1 To 50
             Try
@@ -73,7 +113,7 @@ Public Module TestApp
     End Function
 
     ''' <summary>The main window, opened the program's way (its default instance) once; later calls return it.</summary>
-    Public Function OpenClient(Optional ByVal savedQueue As String = "") As Client
+    Public Function OpenClient() As Client
         Start()
         Run(Sub()
                 If mdlPublic.CurClientForm IsNot Nothing Then Exit Sub
@@ -82,10 +122,21 @@ Public Module TestApp
                 Settings.FirstRun = False
                 Settings.VideosFolder = VideosDir
                 Settings.LastUpdateChecked = Now
-                Settings.QueueState = savedQueue
+                Settings.QueueState = SavedQueue()
                 Global.IvyConverter.My.MyProject.Forms.Client.Show()
             End Sub)
         Return Read(Function() Global.IvyConverter.My.MyProject.Forms.Client)
+    End Function
+
+    ''' <summary>The download that the last run left unfinished (as SaveQueues writes it), restored at the start.</summary>
+    Public ReadOnly SavedItem As New PluginBase.PluginBase.videoItem With {.id = "rain", .name = "Rain on the window", .parentSite = "example", .parentSiteNice = "Example Videos"}
+
+    Private Function SavedQueue() As String
+        Dim saved As New GenQueueSaveType(New GenQueueItemType With {.Type = QueueItemType.Download, .dlItemURl = "http://videos.example/clips/rain.flv", .vItem = SavedItem})
+        Dim serializer As New Xml.Serialization.XmlSerializer(GetType(ArrayList), New Type() {GetType(GenQueueSaveType)})
+        Dim state As New StringWriter
+        serializer.Serialize(state, New ArrayList From {saved})
+        Return state.ToString
     End Function
 
     ''' <summary>Closes the main window as a user does (its queue saved, its message server stopped).</summary>
@@ -94,6 +145,59 @@ Public Module TestApp
         Run(Sub()
                 If mdlPublic.CurClientForm IsNot Nothing Then mdlPublic.CurClientForm.Close()
             End Sub)
+    End Sub
+
+    ''' <summary>A mouse click at a point of a control, as the control receives it (on the UI thread).</summary>
+    Public Sub ClickAt(ByVal target As Control, ByVal x As Integer, ByVal y As Integer)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        For Each handler As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {e})
+        Next
+    End Sub
+
+    ''' <summary>A click on the button of a ListHeader (the top tabs, the sort buttons) that carries the tag.</summary>
+    Public Sub ClickHeaderButton(ByVal header As ListHeader, ByVal tag As String)
+        Dim buttons As Collection = CType(GetType(ListHeader).GetField("buttonCollection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(header), Collection)
+        For Each button As Object In buttons
+            Dim fields As Type = button.GetType()
+            If CStr(fields.GetField("tag").GetValue(button)) = tag Then
+                Dim rect As Rectangle = CType(fields.GetField("drawRect").GetValue(button), Rectangle)
+                ClickAt(header, rect.X + rect.Width \ 2, rect.Y + rect.Height \ 2)
+                Exit Sub
+            End If
+        Next
+        Throw New ArgumentException("no header button " & tag)
+    End Sub
+
+    Public Sub PressEnter(ByVal box As TextBox)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, New Object() {New KeyEventArgs(Keys.Enter)})
+    End Sub
+
+    ''' <summary>Selects the rows of a list with clicks (Ctrl held for the ones after the first).</summary>
+    Public Sub SelectRows(ByVal list As GlacialComponents.Controls.GlacialList, ByVal ParamArray rows() As Integer)
+        list.Items.ClearSelection()
+        For Each row As Integer In rows
+            Dim item As GlacialComponents.Controls.GLItem = list.Items(row)
+            item.GetType().GetField("Selected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(item, True)
+        Next
+        GetType(GlacialComponents.Controls.GlacialList).GetMethod("SelectionChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, Nothing)
+    End Sub
+
+    Public Function RowNames(ByVal list As GlacialComponents.Controls.GlacialList) As List(Of String)
+        Dim names As New List(Of String)
+        For Each item As GlacialComponents.Controls.GLItem In list.Items
+            names.Add(CType(item.Tag, PluginBase.PluginBase.videoItem).name)
+        Next
+        Return names
+    End Function
+
+    ''' <summary>Opens the stand-in site in the main window (a click on its row of the site list) and lists a tab.</summary>
+    Public Sub ShowTab(ByVal form As Client, ByVal tab As String, ByVal rows As Integer)
+        Run(Sub()
+                ClickAt(form.slSiteList, 20, 10)
+                ClickHeaderButton(form.topList, tab)
+            End Sub)
+        Assert.True(WaitUntil(Function() form.currentList.Count = rows And Not form.loadingIndicator.Active))
     End Sub
 
     ''' <summary>A MessageBox or dialog that a step opens is answered by clicking its button with this text.</summary>
