@@ -10,7 +10,7 @@ cp -p "$stubs/tools/mplayer.exe" "$stubs/tools/mencoder.exe" "$stubs/tools/xvidc
 cp -r "$stubs/www/." "$app/www/"
 site="$app/www/videos.example"
 mkdir -p "$site/clips" "$site/thumbs"
-for clip in sunset harbour forest rain city cat night holiday; do
+for clip in sunset harbour forest rain city cat night holiday lake snow train boat; do
     [ -s "$site/clips/$clip.flv" ] && continue
     hue=$(( $(echo -n "$clip" | cksum | cut -d' ' -f1) % 360 ))
     ffmpeg -nostdin -v error -y -f lavfi -i "testsrc=duration=2:size=160x120:rate=15,hue=h=$hue" -f lavfi -i "sine=frequency=440:duration=2" \

@@ -1,0 +1,103 @@
+''' <summary>Options, the plugin manager, updates and registration, against the stand-in servers.</summary>
+<Collection("Client")>
+Public Class DialogTests
+    Private ReadOnly form As Client = TestApp.OpenClient()
+
+    <Fact>
+    Public Sub OptionsApplyKeepsTheChangesAndCancelDropsThem()
+        Run(Sub()
+                Global.IvyConverter.My.MyProject.Forms.Options.Show()
+                Global.IvyConverter.My.MyProject.Forms.Options.downloadLimitBox.Value = 3
+                Global.IvyConverter.My.MyProject.Forms.Options.btnApply.PerformClick()
+                Assert.Equal(3D, Settings.DownloadLimit)
+                Global.IvyConverter.My.MyProject.Forms.Options.Show()
+                Global.IvyConverter.My.MyProject.Forms.Options.downloadLimitBox.Value = 5
+                Global.IvyConverter.My.MyProject.Forms.Options.btnCancel.PerformClick()
+                Assert.Equal(3D, Settings.DownloadLimit)
+                Settings.DownloadLimit = 2
+                Settings.applyChanges()
+            End Sub)
+        ' the version list: a missing DLL is listed as 0.0
+        Assert.Equal(New Version(0, 0), Updates.GetDLLVersion("NoSuch.dll"))
+        Assert.Equal(New Version(1, 1, 0, 0), Updates.GetDLLVersion("PluginBase.dll"))
+    End Sub
+
+    <Fact>
+    Public Sub ThePluginManagerListsNewPluginsAndUninstallWritesTheUpdaterSteps()
+        Dim offered As Updates.UpdateComponent = Updates.GetUpdateFile().updateComponents(1)
+        Assert.Equal("plugins\SiteexamplePlugin.dll", offered.localFile)
+        Assert.False(Updates.CheckNewPlugin(offered))
+        File.Delete(Path.Combine(AppDir, "plugins", "SiteexamplePlugin.dll"))
+        Try
+            Assert.True(Updates.CheckNewPlugin(offered))
+        Finally
+            File.Copy(Path.Combine(AppDir, "www", "updates.example", "plugins", "SiteexamplePlugin.dll"), Path.Combine(AppDir, "plugins", "SiteexamplePlugin.dll"))
+        End Try
+        Try
+            Run(Sub()
+                    Global.IvyConverter.My.MyProject.Forms.Plugins.Show()
+                    Global.IvyConverter.My.MyProject.Forms.Plugins.lstInstalled.SelectedIndex = 0
+                    Global.IvyConverter.My.MyProject.Forms.Plugins.btnUninstall.PerformClick()
+                    Global.IvyConverter.My.MyProject.Forms.Plugins.Hide()
+                End Sub)
+            Dim steps As String = Updates.GetUpdaterLog()
+            Assert.Contains("RemovePlugin example", steps)
+            Assert.Contains("Run ", steps)
+        Finally
+            File.Delete(Path.Combine(AppDir, "updater.inf"))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ANewerComponentIsDownloadedForIvyUpdaterAndAnUnreachableServerChangesNothing()
+        Dim list As String = Path.Combine(AppDir, "www", "updates.example", "site", "uploads", "Ivy", "getUpdates.php")
+        Dim shipped As String = File.ReadAllText(list)
+        File.WriteAllText(Path.Combine(AppDir, "www", "updates.example", "VideoOutput.zip"), "zip")
+        File.AppendAllText(list, "VideoOutput.dll;Video output;9.0.0.0;http://updates.example/VideoOutput.zip;VideoOutput.zip;True" & vbCrLf)
+        Try
+            Settings.LastUpdateChecked = #1/1/2000#
+            Updates.CheckUpdates(False)
+            Assert.True(Settings.LastUpdateChecked > Now.AddMinutes(-5))
+            Assert.Equal("zip", File.ReadAllText(Path.Combine(AppDir, "VideoOutput.zip")))
+            Dim steps() As String = File.ReadAllLines(Path.Combine(AppDir, "updater.inf"))
+            Assert.StartsWith("Kill ", steps(0))
+            Assert.Equal("VideoOutput.dll;Video output;9.0.0.0;http://updates.example/VideoOutput.zip;VideoOutput.zip;True", steps(1))
+            Assert.StartsWith("Run ", steps(2))
+        Finally
+            File.WriteAllText(list, shipped)
+            File.Delete(Path.Combine(AppDir, "updater.inf"))
+            File.Delete(Path.Combine(AppDir, "VideoOutput.zip"))
+        End Try
+        Dim proxy As IWebProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:9")
+        Try
+            Settings.LastUpdateChecked = #1/1/2000#
+            Updates.CheckUpdates(False)
+            Assert.Equal(#1/1/2000#, Settings.LastUpdateChecked)
+            Assert.Equal("", Updates.GetUpdaterLog())
+        Finally
+            WebRequest.DefaultWebProxy = proxy
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RegistrationIsRefusedAndTheLicenceStaysInForce()
+        Assert.False(mdlDishWasher.RegisterUser("A. User", "0123456789ABC"))
+        Settings.cancelChanges()
+        Assert.False(mdlDishWasher.CheckUserValid())
+        Assert.Equal("Demo", Settings.DishType)
+    End Sub
+
+    <Fact>
+    Public Sub TheTrayIconShowsTheCounts()
+        Run(Sub()
+                form.slSummaryList.updateDownloads(2)
+                form.slSummaryList.updateEncodes(1)
+                form.slSummaryList.Refresh()
+                Assert.Equal("Ivy" & vbCrLf & "2 downloads" & vbCrLf & "1 encode", form.NotifyIcon.Text)
+                Assert.True(form.NotifyIcon.Visible)
+                form.slSummaryList.updateDownloads(0)
+                form.slSummaryList.updateEncodes(0)
+            End Sub)
+    End Sub
+End Class

@@ -1,0 +1,97 @@
+''' <summary>The library view and the imports: local files, a URL, a URL from a second start, a DVD title.</summary>
+<Collection("Client")>
+Public Class LibraryTests
+    Private ReadOnly form As Client = TestApp.OpenClient()
+
+    Private Function NewClip(ByVal name As String) As String
+        Dim file As String = Path.Combine(Path.GetTempPath(), name & "-" & Guid.NewGuid.ToString("N").Substring(0, 6) & ".flv")
+        Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=2:size=160x120:rate=15 -f lavfi -i sine=duration=2 -shortest -c:v flv1 -c:a mp3 -ar 22050 """ & file & """").WaitForExit()
+        Return file
+    End Function
+
+    Private Function Local(ByVal file As String) As PluginBase.PluginBase.videoItem
+        Return New PluginBase.PluginBase.videoItem With {.id = file, .parentSite = "local"}
+    End Function
+
+    Private Function Tile(ByVal file As String) As LibraryItemBox
+        Return form.LibraryCont.libraryView.itemPanel.Controls.Cast(Of LibraryItemBox).FirstOrDefault(Function(t) CStr(t.Tag) = file)
+    End Function
+
+    <Fact>
+    Public Sub ImportedFilesAreEncodedIntoTheLibraryAndItsTilesWatchedRenamedRemovedAndDeleted()
+        Dim first As String = NewClip("Beach")
+        Dim second As String = NewClip("Garden")
+        Run(Sub() form.ImportFiles({first, second, Path.Combine(Path.GetTempPath(), "no-such-file.flv")}))
+        Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(Local(first)) And mdlDownloadManager.IsDownloaded(Local(second))))
+        Dim beach As String = mdlDownloadManager.GetFinalPath(Local(first))
+        Dim garden As String = mdlDownloadManager.GetFinalPath(Local(second))
+        Assert.True(WaitUntil(Function() mdlLibrary.getLibrary().Cast(Of mdlLibrary.libraryItem).Any(Function(i) i.filename = garden)))
+        Assert.Null(Read(Function() Status("no-such-file")))
+
+        Run(Sub()
+                ClickAt(form.slSummaryList, 20, 165)
+                Assert.True(form.LibraryCont.Visible)
+                Assert.Equal(mdlLibrary.getLibraryCount(), form.LibraryCont.libraryView.itemPanel.Controls.Count)
+                Dim beachTile As LibraryItemBox = Tile(beach)
+                beachTile.RenameEntryToolStripMenuItem.PerformClick()
+                beachTile.nameTextBox.Text = "Beach at noon"
+                beachTile.nameChanging(Nothing, New KeyEventArgs(Keys.Enter))
+                Assert.Equal("Beach at noon", mdlLibrary.getLibrary().Cast(Of mdlLibrary.libraryItem).First(Function(i) i.filename = beach).name)
+                beachTile.WatchVideoToolStripMenuItem.PerformClick()
+                Dim player As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f Is Preview)
+                Assert.NotNull(player)
+                player.Close()
+            End Sub)
+        AnswerDialog("Yes")
+        Run(Sub() Tile(beach).RemoveEntryToolStripMenuItem.PerformClick())
+        Assert.True(WaitUntil(Function() Tile(beach) Is Nothing))
+        Assert.True(File.Exists(beach))
+        AnswerDialog("Yes")
+        Run(Sub() Tile(garden).DeleteCompletelyMenuItem.PerformClick())
+        Assert.True(WaitUntil(Function() Tile(garden) Is Nothing))
+        Assert.False(File.Exists(garden))
+
+        ' a file dropped on the view joins the library
+        Run(Sub()
+                Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {beach}), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link)
+                GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.LibraryCont.libraryView, New Object() {drop})
+                Assert.NotNull(Tile(beach))
+                showCurrentList()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportURLDownloadsThroughThePluginThatClaimsItAndRefusesAnythingElse()
+        Dim page As New PluginBase.PluginBase.videoItem With {.id = "http://blog.example/holiday.html", .parentSite = "other"}
+        Run(Sub() form.ImportURL("http://blog.example/holiday.html"))
+        Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(page)))
+        Dim rows As Integer = Read(Function() form.downloadList.Count)
+        AnswerDialog("OK")
+        Run(Sub() form.ImportURL("holiday clip"))
+        Assert.Equal(rows, Read(Function() form.downloadList.Count))
+    End Sub
+
+    <Fact>
+    Public Sub AURLFromASecondStartIsDownloaded()
+        Dim watch As New PluginBase.PluginBase.videoItem With {.id = "http://videos.example/watch/rain.html", .parentSite = "example"}
+        Assert.True(New clsMessageClient().SendMessage("--minimized http://videos.example/watch/rain.html"))
+        Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(watch)))
+    End Sub
+
+    <Fact>
+    Public Sub ADVDTitleIsQueuedForEncodingWithItsProfile()
+        Settings.EncoderLimit = 0
+        Try
+            Run(Sub() mdlDownloadManager.AddDVD("Holiday DVD", 2, "default,mpeg4,16:9", "Auto Detect", "128", True))
+            Assert.Equal("Queued Encode", Read(Function() Status("Holiday DVD - Title 2")))
+            mdlQueues.SaveQueues()
+            Assert.Contains("<dlItemURl>default,mpeg4,16:9</dlItemURl>", Settings.QueueState)
+            Assert.Contains("<format>dvdquick</format>", Settings.QueueState)
+            Assert.Contains("dvd://2"" -aid 128 """, Settings.QueueState.Replace("&quot;", """"))
+            Run(Sub() mdlQueues.CancelItem(CType(Row(form.downloadList, "Holiday DVD - Title 2").Tag, PluginBase.PluginBase.videoItem)))
+            Assert.Equal("Cancelled", Read(Function() Status("Holiday DVD - Title 2")))
+        Finally
+            Settings.EncoderLimit = 1
+        End Try
+    End Sub
+End Class
