@@ -23,28 +23,37 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub ThePluginManagerListsNewPluginsAndUninstallWritesTheUpdaterSteps()
+    Public Sub ThePluginManagerInstallsANewPluginAndUninstallsOneThroughTheUpdaterSteps()
+        Dim installed As String = Path.Combine(AppDir, "plugins", "SiteexamplePlugin.dll")
         Dim offered As Updates.UpdateComponent = Updates.GetUpdateFile().updateComponents(1)
-        Assert.Equal("plugins\SiteexamplePlugin.dll", offered.localFile)
         Assert.False(Updates.CheckNewPlugin(offered))
-        File.Delete(Path.Combine(AppDir, "plugins", "SiteexamplePlugin.dll"))
+        File.Delete(installed)
+        Dim manager As Plugins = Read(Function() Global.IvyConverter.My.MyProject.Forms.Plugins)
         Try
             Assert.True(Updates.CheckNewPlugin(offered))
-        Finally
-            File.Copy(Path.Combine(AppDir, "www", "updates.example", "plugins", "SiteexamplePlugin.dll"), Path.Combine(AppDir, "plugins", "SiteexamplePlugin.dll"))
-        End Try
-        Try
+            Run(Sub() manager.Show())
+            Assert.True(WaitUntil(Function() manager.lstNew.Items.Count = 1 And manager.grpInstall.Enabled))
             Run(Sub()
-                    Global.IvyConverter.My.MyProject.Forms.Plugins.Show()
-                    Global.IvyConverter.My.MyProject.Forms.Plugins.lstInstalled.SelectedIndex = 0
-                    Global.IvyConverter.My.MyProject.Forms.Plugins.btnUninstall.PerformClick()
-                    Global.IvyConverter.My.MyProject.Forms.Plugins.Hide()
+                    manager.lstNew.SelectedIndex = 0
+                    manager.btnInstall.PerformClick()
                 End Sub)
-            Dim steps As String = Updates.GetUpdaterLog()
-            Assert.Contains("RemovePlugin example", steps)
-            Assert.Contains("Run ", steps)
+            Assert.True(File.Exists(installed))
+            Dim steps() As String = File.ReadAllLines(Path.Combine(AppDir, "updater.inf"))
+            Assert.StartsWith("Kill ", steps(0))
+            Assert.Equal(offered.updateLine, steps(1))
+            Assert.StartsWith("Run ", steps(2))
+            File.Delete(Path.Combine(AppDir, "updater.inf"))
+            Run(Sub()
+                    manager.lstInstalled.SelectedIndex = 0
+                    manager.btnUninstall.PerformClick()
+                    manager.Hide()
+                End Sub)
+            Dim removal As String = Updates.GetUpdaterLog()
+            Assert.Contains("RemovePlugin example", removal)
+            Assert.Contains("Run ", removal)
         Finally
             File.Delete(Path.Combine(AppDir, "updater.inf"))
+            If Not File.Exists(installed) Then File.Copy(Path.Combine(AppDir, "www", "updates.example", "plugins", "SiteexamplePlugin.dll"), installed)
         End Try
     End Sub
 
@@ -99,5 +108,29 @@ Public Class DialogTests
                 form.slSummaryList.updateDownloads(0)
                 form.slSummaryList.updateEncodes(0)
             End Sub)
+    End Sub
+    <Fact>
+    Public Sub TheWizardSavesEveryPagesChoicesOnFinish()
+        Try
+            Run(Sub()
+                    Dim wizard As Wizard = Global.IvyConverter.My.MyProject.Forms.Wizard
+                    wizard.Show()
+                    wizard.txtVideosDefault.Text = VideosDir
+                    wizard.optPSPYes.Checked = True
+                    wizard.optTrayNo.Checked = True
+                    wizard.tbSteps.SelectedIndex = wizard.tbSteps.TabCount - 1
+                    wizard.btnNext.PerformClick()
+                    Assert.False(wizard.Visible)
+                End Sub)
+            Settings.cancelChanges()
+            Assert.True(Settings.PSPRename)
+            Assert.False(Settings.showInSystray)
+            Assert.False(Settings.FirstRun)
+            Assert.Equal(VideosDir, Settings.VideosFolder)
+        Finally
+            Settings.PSPRename = False
+            Settings.showInSystray = True
+            Settings.applyChanges()
+        End Try
     End Sub
 End Class
