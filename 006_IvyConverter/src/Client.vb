@@ -168,7 +168,7 @@ Public Class Client
     End Sub
 
     Private Sub slSummaryList_summaryHelpClick() Handles slSummaryList.summaryHelpClick
-        Process.Start(mdlPublic.HelpURL)
+        OpenOnDesktop(mdlPublic.HelpURL)
     End Sub
 
     Private Sub slSummaryList_summaryAutomateClick() Handles slSummaryList.summaryAutomateClick
@@ -226,12 +226,7 @@ Public Class Client
 
     Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBrowse.Click
         For Each vItem As PluginBase.PluginBase.videoItem In listGetSelected()
-            Dim url As String = getPlugin(vItem.parentSite).getURLForItem(vItem.id)
-            Try
-                Process.Start(url)
-            Catch ex As Exception
-                Log("Browse " & url & " : " & ex.Message)
-            End Try
+            OpenOnDesktop(getPlugin(vItem.parentSite).getURLForItem(vItem.id))
         Next
     End Sub
 
@@ -264,6 +259,15 @@ Public Class Client
     End Sub
 #End Region
 
+    ''' <summary>A page, file or folder opened by the desktop's default program; a failure is logged.</summary>
+    Private Sub OpenOnDesktop(ByVal target As String)
+        Try
+            Process.Start(target)
+        Catch ex As Exception
+            Log("Open " & target & " : " & ex.Message)
+        End Try
+    End Sub
+
 #Region "Downloads view"
     Private Sub downloadList_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles downloadList.SelectedIndexChanged
         downloadListUpdateButtons()
@@ -272,7 +276,7 @@ Public Class Client
     Private Sub btnDownloadFolder_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDownloadFolder.Click
         For Each vItem As PluginBase.PluginBase.videoItem In downloadListGetSelected()
             If IsDownloaded(vItem) Then
-                Process.Start(Path.GetDirectoryName(GetFinalPath(vItem)))
+                OpenOnDesktop(Path.GetDirectoryName(GetFinalPath(vItem)))
                 Exit For
             End If
         Next
