@@ -103,7 +103,7 @@ Public Class frmUpdate
     Private Sub updateProcess()
 
         Dim infPath As String = Application.StartupPath & "\updater.inf"
-        Dim program As String = Application.StartupPath & "\IvyConverter.exe"
+        Dim program As String = IO.Path.Combine(Application.StartupPath, "IvyConverter.exe")
         ' Without a step list, the helper exits and restarts nothing.
         If IO.File.Exists(infPath) = False Then
             Application.Exit()

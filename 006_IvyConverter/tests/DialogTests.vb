@@ -133,4 +133,30 @@ Public Class DialogTests
             Settings.applyChanges()
         End Try
     End Sub
+    <Fact>
+    Public Sub AStartWithUpdaterStepsHandsOverToIvyUpdaterWhichAppliesThemAndStartsTheProgramAgain()
+        Dim copy As String = Path.Combine(Path.GetTempPath(), "ivy-restart-" & Guid.NewGuid.ToString("N"))
+        For Each file As String In Directory.GetFiles(AppDir, "*", SearchOption.AllDirectories)
+            Dim relative As String = file.Substring(AppDir.Length + 1)
+            If Not (relative.IndexOf("/"c) < 0 Or {"plugins", "images", "ffmpeg", "mplayer"}.Contains(relative.Split("/"c)(0))) Then Continue For
+            Dim target As String = Path.Combine(copy, relative)
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            IO.File.Copy(file, target)
+        Next
+        IO.File.Delete(Path.Combine(copy, "settings.txt"))
+        IO.File.WriteAllText(Path.Combine(copy, "updater.inf"), "RemovePlugin example" & vbCrLf)
+        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(copy, "IvyConverter.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = copy}
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        Try
+            Process.Start(start)
+            Assert.True(WaitUntil(Function() Not IO.File.Exists(Path.Combine(copy, "updater.inf")), 60))
+            Assert.False(IO.File.Exists(Path.Combine(copy, "plugins", "SiteexamplePlugin.dll")))
+            Assert.True(IO.File.Exists(Path.Combine(copy, "plugins", "SiteOtherPlugin.dll")))
+            ' the program is started again: with no steps left it runs its own start (the settings file written)
+            Assert.True(WaitUntil(Function() IO.File.Exists(Path.Combine(copy, "settings.txt")), 60))
+        Finally
+            Process.Start("pkill", "-f """ & copy & """").WaitForExit()
+            Directory.Delete(copy, True)
+        End Try
+    End Sub
 End Class
