@@ -69,14 +69,18 @@ Public Module mdlDownloadManager
         curDlList.Add(vItem, vItem.UniqueID)
         mdlDownloadListFunctions.downloadListAdd(vItem, vItem.UniqueID, vItem.name, vItem.parentSiteNice)
         If url = "" Then
-            mdlListFunctions.listChangeAction(vItem.UniqueID, EncodeQueued)
-            mdlDownloadListFunctions.downloadListChangeStatus(vItem.UniqueID, EncodeQueued)
-            mdlQueues.AddEncodeToQueue(AddressOf UpdateProgress, vItem, If(profile, ProjectSettings.Settings.EncoderProfile))
+            QueueEncode(vItem, If(profile, ProjectSettings.Settings.EncoderProfile))
         Else
             mdlListFunctions.listChangeAction(vItem.UniqueID, DownloadQueued)
             mdlDownloadListFunctions.downloadListChangeStatus(vItem.UniqueID, DownloadQueued)
             mdlQueues.AddDownloadToQueue(url, AddressOf UpdateProgress, vItem)
         End If
+    End Sub
+
+    Private Sub QueueEncode(ByVal vItem As PluginBase.PluginBase.videoItem, ByVal profile As String)
+        mdlListFunctions.listChangeAction(vItem.UniqueID, EncodeQueued)
+        mdlDownloadListFunctions.downloadListChangeStatus(vItem.UniqueID, EncodeQueued)
+        mdlQueues.AddEncodeToQueue(AddressOf UpdateProgress, vItem, profile)
     End Sub
 
     ''' <summary>
@@ -118,12 +122,10 @@ Public Module mdlDownloadManager
                     mdlListFunctions.listUpdateProgress(uid, Downloading, p.percentage, CStr(p.ReceivedSize), CStr(p.totalSize), p.speed)
                     mdlDownloadListFunctions.downloadListUpdateProgess(uid, p.percentage, p.speed)
                     mdlDownloadListFunctions.downloadListUpdateSize(uid, CInt(p.ReceivedSize), CInt(p.totalSize))
-                    If mdlQueues.IsDownloading(vItem) And Not mdlQueues.IsDownloadPaused(vItem) Then mdlDownloadListFunctions.downloadListChangeStatus(uid, Downloading)
+                    If mdlQueues.IsDownloading(vItem) AndAlso Not mdlQueues.IsDownloadPaused(vItem) Then mdlDownloadListFunctions.downloadListChangeStatus(uid, Downloading)
                 Case PluginBase.PluginBase.UpdateProgressStatusType.DownloadComplete
                     mdlQueues.DownloadFileComplete(vItem, e)
-                    mdlListFunctions.listChangeAction(uid, EncodeQueued)
-                    mdlDownloadListFunctions.downloadListChangeStatus(uid, EncodeQueued)
-                    mdlQueues.AddEncodeToQueue(AddressOf UpdateProgress, vItem, ProjectSettings.Settings.EncoderProfile)
+                    QueueEncode(vItem, ProjectSettings.Settings.EncoderProfile)
                 Case PluginBase.PluginBase.UpdateProgressStatusType.Encoding
                     mdlListFunctions.listUpdateProgress(uid, Encoding, progress)
                     mdlDownloadListFunctions.downloadListUpdateProgess(uid, progress, 0)
