@@ -25,7 +25,7 @@ Public Class LibraryTests
         Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(Local(first)) And mdlDownloadManager.IsDownloaded(Local(second))))
         Dim beach As String = mdlDownloadManager.GetFinalPath(Local(first))
         Dim garden As String = mdlDownloadManager.GetFinalPath(Local(second))
-        Assert.True(WaitUntil(Function() mdlLibrary.getLibrary().Cast(Of mdlLibrary.libraryItem).Any(Function(i) i.filename = garden)))
+        Assert.True(WaitUntil(Function() mdlLibrary.getLibrary().Cast(Of mdlLibrary.libraryItem).Count(Function(i) i.filename = beach Or i.filename = garden) = 2))
         Assert.Null(Read(Function() Status("no-such-file")))
 
         Run(Sub()
