@@ -88,6 +88,7 @@ Public Class clsDownload
         ' A finished download is never restarted by resume.
         If completed Then Exit Sub
         downloading = True
+        Dim res As System.Net.HttpWebResponse = Nothing
         Try
             Dim bufferSize As Integer = ProjectSettings.Settings.downloadBufferSize
             Dim buffer() As Byte
@@ -96,7 +97,6 @@ Public Class clsDownload
             Dim updateCounter As Integer = 0
             buffer = New Byte(bufferSize) {}
             bytesRead = 1
-            Dim res As System.Net.HttpWebResponse
             Dim speed As Long = 0
 
             CheckFileStream()
@@ -145,6 +145,7 @@ Public Class clsDownload
 
         Finally
             downloading = False
+            If res IsNot Nothing Then res.Close()
             ' When paused, the stream stays open and no status is sent, so resume keeps appending
             ' to the same stream.
             If paused Then

@@ -65,14 +65,18 @@ Public Class DownloadTests
     <Fact>
     Public Sub CancelErrorAndAlreadyCompleteAreReported()
         Using web As New LocalWeb With {.Delay = 20}
-            Dim dl As Downloader.clsDownload = StartDownload(web, "http://videos.example/clip.flv")
-            Assert.True(WaitFor(UpdateProgressStatusType.Downloading))
-            dl.CancelDownload()
-            Assert.True(WaitFor(UpdateProgressStatusType.DownloadCancelled))
-            Assert.DoesNotContain(UpdateProgressStatusType.DownloadComplete, statuses)
+            ' a cancelled download gives its connection back: two cancels leave none of the two open
+            For i As Integer = 1 To 2
+                statuses.Clear()
+                Dim dl As Downloader.clsDownload = StartDownload(web, "http://videos.example/clip.flv")
+                Assert.True(WaitFor(UpdateProgressStatusType.Downloading))
+                dl.CancelDownload()
+                Assert.True(WaitFor(UpdateProgressStatusType.DownloadCancelled))
+                Assert.DoesNotContain(UpdateProgressStatusType.DownloadComplete, statuses)
+                IO.File.Delete(target)
+            Next
 
             statuses.Clear()
-            IO.File.Delete(target)
             StartDownload(web, "http://videos.example/missing.flv")
             Assert.True(WaitFor(UpdateProgressStatusType.DownloadError))
 

@@ -36,8 +36,7 @@ Public Module mdlSettings
     End Structure
 
     ''' <summary>
-    ''' Returns the first profile whose internalName matches, otherwise the first profile. The
-    ''' defaults reuse internal names, so "default,mpeg4,4:3" always yields the 320x240 profile. An
+    ''' Returns the first profile whose internalName matches, otherwise the first profile. An
     ''' empty list makes Item(0) throw.
     ''' </summary>
     Public Function getProfile(ByVal internalProfName As String) As EncoderProfile
@@ -72,7 +71,7 @@ Public Module mdlSettings
 "mp4")
         listOfProfiles.Add(NewProf)
         'iPod Video 640x480 4:3
-        NewProf = New EncoderProfile("default,mpeg4,4:3", "iPod Video 640x480 4:3 Mpeg-4 Default", "-y  -r 30 -i ""[INPUT_FILE]"" -title ""[TITLE]"" -vol 256 -vcodec xvid -s 640x480 -b 768 -acodec aac -ac 2 -ab 96 -f mp4 ""[OUTPUT_FILE]""", _
+        NewProf = New EncoderProfile("default,mpeg4,640x480,4:3", "iPod Video 640x480 4:3 Mpeg-4 Default", "-y  -r 30 -i ""[INPUT_FILE]"" -title ""[TITLE]"" -vol 256 -vcodec xvid -s 640x480 -b 768 -acodec aac -ac 2 -ab 96 -f mp4 ""[OUTPUT_FILE]""", _
 """[INPUT_FILE]"" -ofps 25.00 -mc 0 -v -vf scale=640:480,harddup -oac mp3lame -ovc lavc -lavcopts acodec=aac:abitrate=128:vcodec=mpeg4:vbitrate=600:mbd=2:cmp=2:subcmp=2:trell=yes:v4mv=yes:aic=2:vglobal=1:aglobal=1 -ffourcc mp4v -srate 48000 -af resample=48000:1:0 -info name=""[TITLE]"" -o ""[OUTPUT_FILE]""", _
 "-y -r 25 -async 1 -ar 48000 -i ""[INPUT_FILE]"" -title ""[TITLE]"" -vol 256 -vcodec copy -acodec aac -ac 2 -ab 96 -f mp4 ""[OUTPUT_FILE]""", _
 "mp4")
@@ -84,7 +83,7 @@ Public Module mdlSettings
 "mp4")
         listOfProfiles.Add(NewProf)
         'iPod Video 640x360 16:9
-        NewProf = New EncoderProfile("default,mpeg4,16:9", "iPod Video 640x360 16:9 Mpeg-4", "-y  -r 30 -i ""[INPUT_FILE]"" -title ""[TITLE]"" -vol 256 -vcodec xvid -s 640x360 -b 768 -acodec aac -ac 2 -ab 96 -f mp4 ""[OUTPUT_FILE]""", _
+        NewProf = New EncoderProfile("default,mpeg4,640x360,16:9", "iPod Video 640x360 16:9 Mpeg-4", "-y  -r 30 -i ""[INPUT_FILE]"" -title ""[TITLE]"" -vol 256 -vcodec xvid -s 640x360 -b 768 -acodec aac -ac 2 -ab 96 -f mp4 ""[OUTPUT_FILE]""", _
 """[INPUT_FILE]"" -ofps 25.00 -mc 0 -v -vf scale=640:360,harddup -oac mp3lame -ovc lavc -lavcopts acodec=aac:abitrate=128:vcodec=mpeg4:vbitrate=600:mbd=2:cmp=2:subcmp=2:trell=yes:v4mv=yes:aic=2:vglobal=1:aglobal=1 -ffourcc mp4v -srate 48000 -af resample=48000:1:0 -info name=""[TITLE]"" -o ""[OUTPUT_FILE]""", _
 "-y -r 25 -async 1 -ar 48000 -i ""[INPUT_FILE]"" -title ""[TITLE]"" -vol 256 -vcodec copy -acodec aac -ac 2 -ab 96 -f mp4 ""[OUTPUT_FILE]""", _
 "mp4")

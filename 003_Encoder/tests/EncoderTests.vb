@@ -50,6 +50,16 @@ Public Class EncoderTests
     End Sub
 
     <Fact>
+    Public Sub EachShippedProfileIsFoundByItsOwnName()
+        For Each profile As mdlSettings.EncoderProfile In mdlSettings.GetProfileList().ToArray()
+            Assert.Equal(profile.DisplayName, mdlSettings.getProfile(profile.internalName).DisplayName)
+        Next
+        Assert.Contains("320x240", mdlSettings.getProfile("default,mpeg4,4:3").DisplayName)
+        Assert.Contains("320x180", mdlSettings.getProfile("default,mpeg4,16:9").DisplayName)
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub AFailedFfmpegStepFallsBackToMencoder()
         Dim broken As mdlSettings.EncoderProfile = mdlSettings.getProfile("default,mpeg4,16:9")
         broken.internalName = "broken-ffmpeg"

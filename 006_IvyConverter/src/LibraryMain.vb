@@ -27,7 +27,7 @@ Public Class LibraryMain
         Me.Cursor = Cursors.WaitCursor
 
         'get a list of items from the library
-        Dim libraryItems As ArrayList = mdlLibrary.getLibrary((newPage - 1) * Me.ITEMS_PER_PAGE, 100)
+        Dim libraryItems As ArrayList = mdlLibrary.getLibrary((newPage - 1) * Me.ITEMS_PER_PAGE, Me.ITEMS_PER_PAGE)
 
         For Each item As mdlLibrary.libraryItem In libraryItems
             Dim aBox As New LibraryItemBox
@@ -59,7 +59,8 @@ Public Class LibraryMain
             mdlLibrary.addToLibrary(title, fileName)
         Next c
 
-        ' Stays on the current page after adding, and the page count is not recounted.
+        ' Stays on the current page after adding, with the page count recounted.
+        page.maxPage = Math.Ceiling(mdlLibrary.getLibraryCount() / Me.ITEMS_PER_PAGE)
         repopulate(page.currentPage)
     End Sub
     Private Sub libraryView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles libraryView.DragEnter

@@ -48,7 +48,7 @@ Module mdlCache
             Dim fiCache As System.IO.FileInfo
             Dim filesize As Decimal = 0
 
-            Dim maxTime As New TimeSpan(0, ProjectSettings.Settings.CacheExpireMinutes, 0, 0)
+            Dim maxTime As New TimeSpan(0, 0, ProjectSettings.Settings.CacheExpireMinutes, 0)
             For Each fiCache In afiCache
                 ' Files are visited in directory order, not oldest first.
                 If Now - fiCache.LastAccessTime > maxTime Then

@@ -326,8 +326,13 @@ Module mdlListFunctions
                     Client.currentList.Items(i).SubItems(Client.currentList.Columns.GetColumnIndex("Sort")).Text = _
                      CStr(rating)
                 Case "duration"
+                    ' Seconds, zero-padded like the views key, so "12:40" sorts after "2:05".
+                    Dim seconds As Integer = 0
+                    For Each part As String In vItem.duration.Split(":"c)
+                        seconds = seconds * 60 + Val(part)
+                    Next
                     Client.currentList.Items(i).SubItems(Client.currentList.Columns.GetColumnIndex("Sort")).Text = _
-                     vItem.duration.ToString
+                     Format(seconds, "0000000")
                 Case "views"
                     Dim views As Integer = CInt(vItem.views)
                     ' Zero-padding makes the text order match the numeric order, e.g. 42 becomes

@@ -23,6 +23,26 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub CleanCacheNowRemovesFilesUnreadForLongerThanTheExpiryWhileTheCacheIsOverItsSize()
+        Dim cache As String = Path.Combine(AppDir, "Cache")
+        For i As Integer = 1 To Settings.maxPageCacheSize + 1
+            File.WriteAllBytes(Path.Combine(cache, "old-" & i & ".html"), New Byte(1048575) {})
+            File.SetLastAccessTime(Path.Combine(cache, "old-" & i & ".html"), Now.AddHours(-3))
+        Next
+        Dim recent As String = Path.Combine(cache, "recent.html")
+        File.WriteAllBytes(recent, New Byte(1048575) {})
+        Run(Sub()
+                Global.IvyConverter.My.MyProject.Forms.Options.Show()
+                Global.IvyConverter.My.MyProject.Forms.Options.tbAll.SelectedTab = Global.IvyConverter.My.MyProject.Forms.Options.cacheTab
+                Global.IvyConverter.My.MyProject.Forms.Options.btnCleanCache.PerformClick()
+                Global.IvyConverter.My.MyProject.Forms.Options.btnCancel.PerformClick()
+            End Sub)
+        Assert.True(WaitUntil(Function() New DirectoryInfo(cache).GetFiles().Sum(Function(f) f.Length) <= Settings.maxPageCacheSize * 1048576L, 10))
+        Assert.True(File.Exists(recent))
+        File.Delete(recent)
+    End Sub
+
+    <Fact>
     Public Sub ThePluginManagerInstallsANewPluginAndUninstallsOneThroughTheUpdaterSteps()
         Dim installed As String = Path.Combine(AppDir, "plugins", "SiteexamplePlugin.dll")
         Dim offered As Updates.UpdateComponent = Updates.GetUpdateFile().updateComponents(1)

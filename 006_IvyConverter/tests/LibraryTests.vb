@@ -50,12 +50,30 @@ Public Class LibraryTests
         Run(Sub() Tile(garden).DeleteCompletelyMenuItem.PerformClick())
         Assert.True(WaitUntil(Function() Tile(garden) Is Nothing))
         Assert.False(File.Exists(garden))
+        Run(Sub() showCurrentList())
+    End Sub
 
-        ' a file dropped on the view joins the library
+    <Fact>
+    Public Sub FilesDroppedOnTheLibraryJoinItAndItsPagesShowEachItemOnce()
+        Dim clip As String = NewClip("Drop")
+        Dim dropped As New List(Of String)
+        For i As Integer = 1 To 100
+            dropped.Add(Path.Combine(Path.GetDirectoryName(clip), "drop-" & Guid.NewGuid.ToString("N") & ".flv"))
+            File.Copy(clip, dropped.Last)
+        Next
         Run(Sub()
-                Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {beach}), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link)
+                ClickAt(form.slSummaryList, 20, 165)
+                Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, dropped.ToArray()), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link)
                 GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.LibraryCont.libraryView, New Object() {drop})
-                Assert.NotNull(Tile(beach))
+                Dim count As Integer = mdlLibrary.getLibraryCount()
+                Assert.Equal(2, form.LibraryCont.page.maxPage)
+                Dim firstPage As List(Of String) = form.LibraryCont.libraryView.itemPanel.Controls.Cast(Of Control).Select(Function(t) CStr(t.Tag)).ToList()
+                form.LibraryCont.page.goForwards()
+                Dim secondPage As List(Of String) = form.LibraryCont.libraryView.itemPanel.Controls.Cast(Of Control).Select(Function(t) CStr(t.Tag)).ToList()
+                Assert.Equal(99, firstPage.Count)
+                Assert.Empty(firstPage.Intersect(secondPage))
+                Assert.Equal(count, firstPage.Count + secondPage.Count)
+                Assert.Subset(firstPage.Concat(secondPage).ToHashSet(), dropped.ToHashSet())
                 showCurrentList()
             End Sub)
     End Sub

@@ -43,6 +43,9 @@ Public Class ListTests
                 Assert.Equal({"Forest walk", "Sunset over the bay", "Harbour at dawn", "A video without its clip", "A removed video"}, RowNames(form.currentList))
                 ClickHeaderButton(form.ListHeader, "name")
                 Assert.Equal("A removed video", RowNames(form.currentList)(0))
+                ' durations in time order: 0:02, 0:02, 1:10, 2:05, 12:40
+                ClickHeaderButton(form.ListHeader, "duration")
+                Assert.Equal({"Forest walk", "A removed video", "Harbour at dawn"}, RowNames(form.currentList).Skip(2))
             End Sub)
     End Sub
 
