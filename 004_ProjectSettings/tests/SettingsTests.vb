@@ -12,6 +12,7 @@ Public Class SettingsTests
         Try
             Assert.Equal(2D, Settings.DownloadLimit)
             Assert.Equal("Demo", Settings.DishType)
+            Assert.Equal(0, Settings.automateRules.Count)
             Settings.DownloadLimit = 5
             Settings.VideosFolder = "C:\My Videos=new" & vbCrLf & "x"
             Settings.applyChanges()

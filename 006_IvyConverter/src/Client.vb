@@ -149,7 +149,11 @@ Public Class Client
     End Sub
 
     Private Sub slSummaryList_summaryOptionsClick() Handles slSummaryList.summaryOptionsClick
-        Options.ShowDialog(Me)
+        Using dialog As New Options
+            dialog.ShowDialog(Me)
+        End Using
+        ' Options' Apply and Cancel end the dialog with Hide, after which Mono leaves its owner disabled.
+        Enabled = True
         NotifyIcon.Visible = Settings.showInSystray
     End Sub
 
@@ -172,15 +176,21 @@ Public Class Client
     End Sub
 
     Private Sub slSummaryList_summaryAutomateClick() Handles slSummaryList.summaryAutomateClick
-        Automate.ShowDialog(Me)
+        Using dialog As New Automate
+            dialog.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub slSummaryList_summaryDVDClick() Handles slSummaryList.summaryDVDClick
-        DVDEncode.ShowDialog(Me)
+        Using dialog As New DVDEncode
+            dialog.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub slSummaryList_summaryRegisterClick() Handles slSummaryList.summaryRegisterClick
-        Register.ShowDialog(Me)
+        Using dialog As New Register
+            dialog.ShowDialog(Me)
+        End Using
         slSummaryList.Invalidate()
         ShowDemoDays()
     End Sub

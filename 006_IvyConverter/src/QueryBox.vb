@@ -28,7 +28,7 @@ Public Class QueryBox
         For Each c As Control In New Control() {New Label With {.Text = "Download", .AutoSize = True}, nudHowMany, cboHowManyString, cboPlugin, cboAction, txtSearch, btnAdd, btnRemove}
             c.Location = New Point(x, 3)
             Controls.Add(c)
-            x += If(c.AutoSize, 60, c.Width + 4)
+            x += If(TypeOf c Is Label, 60, c.Width + 4)
         Next
         Try
             For Each plugin As String In PluginBase.PluginBase.getVisiblePluginList(False)

@@ -85,8 +85,9 @@ Public Module mdlDownloadManager
 
     ''' <summary>
     ''' Queues a DVD title's encode with the chosen profile. The source is the title as mencoder takes it; the audio
-    ''' track and drive follow as mencoder options, closing and reopening the quotes that the profiles put around
-    ''' the input. A quick test encodes only the start (format "dvdquick").
+    ''' track, the quick test's frame limit (the 3000 frames that clsEncoder counts its progress against) and the drive
+    ''' (a drive or a DVD-Video folder) follow as mencoder options, inside the quotes that the profiles put around the
+    ''' input: "dvd://2" -aid 128 -frames 3000 -dvd-device "D:". A quick test encodes only the start (format "dvdquick").
     ''' </summary>
     Public Sub AddDVD(ByVal name As String, ByVal title As Integer, ByVal profile As String, ByVal drive As String, ByVal audioId As String, ByVal quickTest As Boolean)
         Dim vItem As New PluginBase.PluginBase.videoItem
@@ -95,12 +96,11 @@ Public Module mdlDownloadManager
         vItem.parentSite = "dvd"
         vItem.parentSiteNice = "DVD"
         vItem.source = "dvd://" & title
-        If audioId <> "" Or (drive <> "" And drive <> "Auto Detect") Then
-            vItem.source &= """"
-            If audioId <> "" Then vItem.source &= " -aid " & audioId
-            If drive <> "" And drive <> "Auto Detect" Then vItem.source &= " -dvd-device " & drive.Substring(0, 1) & ":"
-            vItem.source &= " """
-        End If
+        Dim options As String = ""
+        If audioId <> "" Then options &= " -aid " & audioId
+        If quickTest Then options &= " -frames 3000"
+        If drive <> "" And drive <> "Auto Detect" Then options &= " -dvd-device " & drive.TrimEnd("\"c)
+        If options <> "" Then vItem.source &= """" & options.Insert(options.LastIndexOf(" ") + 1, """")
         vItem.format = If(quickTest, "dvdquick", "dvd")
         StartItem(vItem, "", profile)
     End Sub

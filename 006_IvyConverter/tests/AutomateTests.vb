@@ -16,6 +16,12 @@ Public Class AutomateTests
         Settings.automateRules = New Collection From {Rule("Use Search", 1, "cat"), Rule("toprated", 2, "")}
         Run(Sub()
                 Global.IvyConverter.My.MyProject.Forms.Automate.Show()
+                ' every control of a rule row takes a click at its centre (the + and - buttons too)
+                For Each row As Control In Global.IvyConverter.My.MyProject.Forms.Automate.pnlRules.Controls
+                    For Each c As Control In row.Controls
+                        Assert.Same(c, row.GetChildAtPoint(New Point(c.Left + c.Width \ 2, c.Top + c.Height \ 2)))
+                    Next
+                Next
                 Global.IvyConverter.My.MyProject.Forms.Automate.btnApply.PerformClick()
             End Sub)
         Dim saved As Collection = Settings.automateRules

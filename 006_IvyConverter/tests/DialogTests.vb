@@ -43,6 +43,43 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub EachDialogOfTheMainWindowShowsItsFreshStateEveryTimeItOpens()
+        Settings.automateRules = New Collection From {New Settings.automateRule With {.action = "Use Search", .howMany = 1, .howManyString = "newest", .plugin = "example", .search = "cat"}}
+        Settings.DishType = "Demo00"
+        Try
+            For pass As Integer = 1 To 2
+                Assert.Equal(2, FromSummaryDialog(Of Automate)(35, Function(d)
+                                                                       Dim rows As Integer = d.pnlRules.Controls.Count
+                                                                       d.btnApply.PerformClick()
+                                                                       Return rows
+                                                                   End Function))
+                Assert.Equal(0, FromSummaryDialog(Of Options)(57, Function(d)
+                                                                      Dim tab As Integer = d.tbAll.SelectedIndex
+                                                                      d.tbAll.SelectedTab = d.cacheTab
+                                                                      d.btnCancel.PerformClick()
+                                                                      Return tab
+                                                                  End Function))
+                ' the main window takes clicks again
+                Assert.True(Read(Function() form.Enabled))
+                Assert.Equal(True, FromSummaryDialog(Of DVDEncode)(145, Function(d)
+                                                                            Dim quick As Boolean = d.chkEncodeTest.Checked
+                                                                            d.chkEncodeTest.Checked = False
+                                                                            Return quick
+                                                                        End Function))
+                Assert.Equal("", FromSummaryDialog(Of Register)(189, Function(d)
+                                                                         Dim name As String = d.UserName.Text
+                                                                         d.UserName.Text = "A. User"
+                                                                         Return name
+                                                                     End Function))
+            Next
+        Finally
+            Settings.automateRules = New Collection
+            Settings.DishType = "Demo"
+            Settings.applyChanges()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ThePluginManagerInstallsANewPluginAndUninstallsOneThroughTheUpdaterSteps()
         Dim installed As String = Path.Combine(AppDir, "plugins", "SiteexamplePlugin.dll")
         Dim offered As Updates.UpdateComponent = Updates.GetUpdateFile().updateComponents(1)
@@ -155,20 +192,10 @@ Public Class DialogTests
     End Sub
     <Fact>
     Public Sub AStartWithUpdaterStepsHandsOverToIvyUpdaterWhichAppliesThemAndStartsTheProgramAgain()
-        Dim copy As String = Path.Combine(Path.GetTempPath(), "ivy-restart-" & Guid.NewGuid.ToString("N"))
-        For Each file As String In Directory.GetFiles(AppDir, "*", SearchOption.AllDirectories)
-            Dim relative As String = file.Substring(AppDir.Length + 1)
-            If Not (relative.IndexOf("/"c) < 0 Or {"plugins", "images", "ffmpeg", "mplayer"}.Contains(relative.Split("/"c)(0))) Then Continue For
-            Dim target As String = Path.Combine(copy, relative)
-            Directory.CreateDirectory(Path.GetDirectoryName(target))
-            IO.File.Copy(file, target)
-        Next
-        IO.File.Delete(Path.Combine(copy, "settings.txt"))
+        Dim copy As String = CopyOfApp()
         IO.File.WriteAllText(Path.Combine(copy, "updater.inf"), "RemovePlugin example" & vbCrLf)
-        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(copy, "IvyConverter.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = copy}
-        start.EnvironmentVariables("MONO_IOMAP") = "all"
         Try
-            Process.Start(start)
+            StartCopy(copy)
             Assert.True(WaitUntil(Function() Not IO.File.Exists(Path.Combine(copy, "updater.inf")), 60))
             Assert.False(IO.File.Exists(Path.Combine(copy, "plugins", "SiteexamplePlugin.dll")))
             Assert.True(IO.File.Exists(Path.Combine(copy, "plugins", "SiteOtherPlugin.dll")))

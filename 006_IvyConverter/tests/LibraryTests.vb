@@ -105,11 +105,32 @@ Public Class LibraryTests
             mdlQueues.SaveQueues()
             Assert.Contains("<dlItemURl>default,mpeg4,16:9</dlItemURl>", Settings.QueueState)
             Assert.Contains("<format>dvdquick</format>", Settings.QueueState)
-            Assert.Contains("dvd://2"" -aid 128 """, Settings.QueueState.Replace("&quot;", """"))
+            Assert.Contains("dvd://2"" -aid 128 -frames ""3000", Settings.QueueState.Replace("&quot;", """"))
             Run(Sub() mdlQueues.CancelItem(CType(Row(form.downloadList, "Holiday DVD - Title 2").Tag, PluginBase.PluginBase.videoItem)))
             Assert.Equal("Cancelled", Read(Function() Status("Holiday DVD - Title 2")))
         Finally
             Settings.EncoderLimit = 1
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ADVDFolderTitleIsEncodedAtTheProfilesSizeAndTheQuickTestStopsAtItsFrameLimit()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "ivy-dvd-" & Guid.NewGuid.ToString("N"))
+        Dim title As String = folder & ".mpg"
+        Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=130:size=352x288:rate=25 -f lavfi -i sine=duration=130 -target pal-dvd -s 352x288 -b:v 500k """ & title & """").WaitForExit()
+        Dim author As New ProcessStartInfo("dvdauthor", "-o """ & folder & """ -t """ & title & """") With {.UseShellExecute = False, .RedirectStandardError = True}
+        author.EnvironmentVariables("VIDEO_FORMAT") = "PAL"
+        Process.Start(author).StandardError.ReadToEnd()
+        author.Arguments = "-o """ & folder & """ -T"
+        Process.Start(author).StandardError.ReadToEnd()
+        Run(Sub() mdlDownloadManager.AddDVD("Test DVD", 1, "default,mpeg4,16:9", folder, "128", True))
+        Dim dvd As PluginBase.PluginBase.videoItem = Read(Function() CType(Row(form.downloadList, "Test DVD - Title 1").Tag, PluginBase.PluginBase.videoItem))
+        Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(dvd), 180))
+        Dim probe As New ProcessStartInfo("ffprobe", "-v error -select_streams v -show_entries stream=width,height:format=duration -of csv=p=0 """ & mdlDownloadManager.GetFinalPath(dvd) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim info() As String = Process.Start(probe).StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal("320,180", info(0))
+        Assert.InRange(Val(info(1)), 110, 121)
+        Directory.Delete(folder, True)
+        File.Delete(title)
     End Sub
 End Class

@@ -8,6 +8,27 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AStartUpgradesTheSettingsOfTheOldVersionsUserConfig()
+        Dim copy As String = CopyOfApp()
+        Dim home As String = Path.Combine(copy, "home")
+        Dim oldConfig As String = Path.Combine(home, ".local", "share", "IvyConverter_evidencehere", GetType(Client).Assembly.GetName().Version.ToString, "user.config")
+        Directory.CreateDirectory(Path.GetDirectoryName(oldConfig))
+        File.WriteAllText(oldConfig, "<?xml version=""1.0"" encoding=""utf-8""?><configuration><userSettings><IvyConverter.My.MySettings>" &
+            "<setting name=""VideosFolder"" serializeAs=""String""><value>old-videos</value></setting>" &
+            "<setting name=""DownloadLimit"" serializeAs=""String""><value>4</value></setting></IvyConverter.My.MySettings></userSettings></configuration>")
+        Dim settingsFile As String = Path.Combine(copy, "settings.txt")
+        Try
+            StartCopy(copy, home)
+            Assert.True(WaitUntil(Function() File.Exists(settingsFile) AndAlso File.ReadAllText(settingsFile).Contains("DownloadLimit="), 60))
+            Assert.Contains("VideosFolder=old-videos", File.ReadAllText(settingsFile))
+            Assert.Contains("DownloadLimit=4", File.ReadAllText(settingsFile))
+        Finally
+            Process.Start("pkill", "-f """ & copy & """").WaitForExit()
+            Directory.Delete(copy, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClientOpensWithItsViewsAndStartStepsDone()
         Dim form As Client = TestApp.OpenClient()
         Run(Sub()

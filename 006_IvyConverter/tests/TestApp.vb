@@ -123,6 +123,8 @@ Public Module TestApp
                 Settings.VideosFolder = VideosDir
                 Settings.LastUpdateChecked = Now
                 Settings.QueueState = SavedQueue()
+                ' applied, so that a dialog's Cancel (Settings.cancelChanges) keeps them
+                Settings.applyChanges()
                 Global.IvyConverter.My.MyProject.Forms.Client.Show()
             End Sub)
         Return Read(Function() Global.IvyConverter.My.MyProject.Forms.Client)
@@ -224,6 +226,64 @@ Public Module TestApp
                                      Next
                                  End Sub) With {.IsBackground = True}
         answer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the summary list's row at y, runs look on the modal dialog of type T that the click opens (on the UI
+    ''' thread), closes the dialog if look left it open, and returns what look returned.
+    ''' </summary>
+    Public Function FromSummaryDialog(Of T As Form)(ByVal y As Integer, ByVal look As Func(Of T, Object)) As Object
+        Dim result As Object = Nothing
+        Dim failure As Exception = Nothing
+        Dim seen As Integer = 0
+        Dim reader As New Thread(Sub()
+                                     For i As Integer = 1 To 100
+                                         Thread.Sleep(100)
+                                         Dim done As Boolean = False
+                                         marshal.Invoke(Sub()
+                                                            Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                                            If dialog Is Nothing Then Exit Sub
+                                                            ' a user's half second after it opened (its Load may have started work)
+                                                            seen += 1
+                                                            If seen < 5 Then Exit Sub
+                                                            Try
+                                                                result = look(dialog)
+                                                            Catch ex As Exception
+                                                                failure = ex
+                                                            End Try
+                                                            If dialog.Visible Then dialog.Close()
+                                                            done = True
+                                                        End Sub)
+                                         If done Then Exit Sub
+                                     Next
+                                 End Sub) With {.IsBackground = True}
+        reader.Start()
+        Run(Sub() ClickAt(mdlPublic.CurClientForm.slSummaryList, 20, y))
+        reader.Join()
+        If failure IsNot Nothing Then Throw New Exception("dialog: " & failure.Message, failure)
+        Return result
+    End Function
+
+    ''' <summary>A copy of the application folder (programs, plugins, images, tools) that a started program can change.</summary>
+    Public Function CopyOfApp() As String
+        Dim copy As String = Path.Combine(Path.GetTempPath(), "ivy-copy-" & Guid.NewGuid.ToString("N"))
+        For Each file As String In Directory.GetFiles(AppDir, "*", SearchOption.AllDirectories)
+            Dim relative As String = file.Substring(AppDir.Length + 1)
+            If Not (relative.IndexOf("/"c) < 0 Or {"plugins", "images", "ffmpeg", "mplayer"}.Contains(relative.Split("/"c)(0))) Then Continue For
+            Dim target As String = Path.Combine(copy, relative)
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            IO.File.Copy(file, target)
+        Next
+        IO.File.Delete(Path.Combine(copy, "settings.txt"))
+        Return copy
+    End Function
+
+    ''' <summary>Starts the program in a copy of the application folder, with the environment's HOME replaced when given.</summary>
+    Public Sub StartCopy(ByVal copy As String, Optional ByVal home As String = Nothing)
+        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(copy, "IvyConverter.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = copy}
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        If home IsNot Nothing Then start.EnvironmentVariables("HOME") = home
+        Process.Start(start)
     End Sub
 
     Private Function FindButtons(ByVal parent As Control) As List(Of Button)
