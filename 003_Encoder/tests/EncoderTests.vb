@@ -95,10 +95,16 @@ Public Class EncoderTests
         Dim longClip As String = IO.Path.Combine(dir, "long.flv")
         Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=120:size=640x480:rate=30 -c:v flv1 """ & longClip & """").WaitForExit()
         Dim encoder As clsEncoder = Encode(longClip, "default,mpeg4,4:3")
+        ' a running encode reports its progress
         For i As Integer = 1 To 100
-            If progress.Count > 0 Then Exit For
+            SyncLock statuses
+                If progress.Any(Function(p) p > 0) Then Exit For
+            End SyncLock
             Threading.Thread.Sleep(100)
         Next
+        SyncLock statuses
+            Assert.Contains(progress, Function(p) p > 0 And p < 100)
+        End SyncLock
         encoder.CloseProcess()
         Assert.Equal(UpdateProgressStatusType.EncodeCancelled, Ended())
         IO.Directory.Delete(dir, True)

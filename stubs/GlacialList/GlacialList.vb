@@ -453,7 +453,7 @@ Public Class GlacialList
             ctrl.Visible = True
             shown.Add(ctrl)
             If Not subItem.ControlAndText Then Exit Sub
-            textArea = New Rectangle(cell.Left + width + 8, textArea.Top, Math.Max(0, cell.Right - width - 10), textArea.Height)
+            textArea = New Rectangle(cell.Left + width + 8, textArea.Top, Math.Max(0, cell.Width - width - 10), textArea.Height)
         End If
         TextRenderer.DrawText(g, subItem.Text.Replace(vbCrLf, vbLf), Font, textArea, textColor, AlignmentFlags(column.TextAlignment) Or TextFormatFlags.WordBreak Or TextFormatFlags.EndEllipsis)
     End Sub

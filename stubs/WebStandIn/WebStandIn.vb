@@ -61,7 +61,7 @@ Public Class WebStandIn
 
     Private Shared Sub Send(ByVal stream As NetworkStream, ByVal status As String, ByVal extraHeaders As String, ByVal body() As Byte, ByVal start As Integer)
         Dim head As String = "HTTP/1.1 " & status & vbCrLf & "Accept-Ranges: bytes" & vbCrLf & extraHeaders & _
-            "Content-Length: " & (body.Length - start) & vbCrLf & "Connection: close" & vbCrLf & vbCrLf
+            "Content-Length: " & (body.Length - start) & vbCrLf & "Connection: close" & vbCrLf & "Proxy-Connection: close" & vbCrLf & vbCrLf
         Dim headBytes() As Byte = Text.Encoding.ASCII.GetBytes(head)
         stream.Write(headBytes, 0, headBytes.Length)
         stream.Write(body, start, body.Length - start)
