@@ -145,7 +145,6 @@ Public Class clsDownload
 
         Finally
             downloading = False
-            If res IsNot Nothing Then res.Close()
             ' When paused, the stream stays open and no status is sent, so resume keeps appending
             ' to the same stream.
             If paused Then
@@ -161,6 +160,8 @@ Public Class clsDownload
                     End If
                 End If
             End If
+            ' Last, as closing may wait: a resume started meanwhile must not change what was decided above.
+            If res IsNot Nothing Then res.Close()
         End Try
     End Sub
 
