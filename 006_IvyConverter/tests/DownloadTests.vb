@@ -75,10 +75,7 @@ Public Class DownloadTests
                 Assert.InRange(CLng(forestRanges(1).Substring(6).TrimEnd("-"c)), onDisk, Long.MaxValue)
                 Assert.True(WaitUntil(Function() Status("City lights") = "Completed"))
             Finally
-                Run(Sub() showCurrentList())
-                Settings.DownloadLimit = 2
-                slow.Dispose()
-                UseStandIn()
+                EndSlowSite(slow)
             End Try
     End Sub
 
@@ -113,10 +110,7 @@ Public Class DownloadTests
                         Assert.Equal(0, form.slSummaryList.getDownloadCount())
                     End Sub)
             Finally
-                Run(Sub() showCurrentList())
-                Settings.DownloadLimit = 2
-                slow.Dispose()
-                UseStandIn()
+                EndSlowSite(slow)
             End Try
     End Sub
 

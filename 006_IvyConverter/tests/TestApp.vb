@@ -24,6 +24,14 @@ Public Module TestApp
         Return slow
     End Function
 
+    ''' <summary>After a test with the slow site: the video list shown again, the download limit back at 2, the stand-in as proxy.</summary>
+    Public Sub EndSlowSite(ByVal slow As LocalWeb)
+        Run(Sub() showCurrentList())
+        Settings.DownloadLimit = 2
+        slow.Dispose()
+        UseStandIn()
+    End Sub
+
     Public Sub UseStandIn()
         WebRequest.DefaultWebProxy = standInProxy
     End Sub
