@@ -114,23 +114,44 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub ADVDFolderTitleIsEncodedAtTheProfilesSizeAndTheQuickTestStopsAtItsFrameLimit()
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "ivy-dvd-" & Guid.NewGuid.ToString("N"))
-        Dim title As String = folder & ".mpg"
+    Public Sub ADVDFolderTitleChosenInTheDVDDialogIsEncodedAtTheProfilesSizeAndTheQuickTestStopsAtItsFrameLimit()
+        ' the drive "X:\" is a DVD-Video folder "X:" in the application folder, where the program runs mplayer
+        Dim folder As String = Path.Combine(AppDir, "X:")
+        Dim title As String = Path.Combine(Path.GetTempPath(), "ivy-dvd-" & Guid.NewGuid.ToString("N") & ".mpg")
         Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=130:size=352x288:rate=25 -f lavfi -i sine=duration=130 -target pal-dvd -s 352x288 -b:v 500k """ & title & """").WaitForExit()
         Dim author As New ProcessStartInfo("dvdauthor", "-o """ & folder & """ -t """ & title & """") With {.UseShellExecute = False, .RedirectStandardError = True}
         author.EnvironmentVariables("VIDEO_FORMAT") = "PAL"
         Process.Start(author).StandardError.ReadToEnd()
         author.Arguments = "-o """ & folder & """ -T"
         Process.Start(author).StandardError.ReadToEnd()
-        Run(Sub() mdlDownloadManager.AddDVD("Test DVD", 1, "default,mpeg4,16:9", folder, "128", True))
-        Dim dvd As PluginBase.PluginBase.videoItem = Read(Function() CType(Row(form.downloadList, "Test DVD - Title 1").Tag, PluginBase.PluginBase.videoItem))
-        Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(dvd), 180))
-        Dim probe As New ProcessStartInfo("ffprobe", "-v error -select_streams v -show_entries stream=width,height:format=duration -of csv=p=0 """ & mdlDownloadManager.GetFinalPath(dvd) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Dim info() As String = Process.Start(probe).StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        Assert.Equal("320,180", info(0))
-        Assert.InRange(Val(info(1)), 110, 121)
-        Directory.Delete(folder, True)
-        File.Delete(title)
+        Try
+            Dim opened As New Thread(Sub() Run(Sub() ClickAt(form.slSummaryList, 20, 145))) With {.IsBackground = True}
+            opened.Start()
+            Assert.True(WaitUntil(Function() Application.OpenForms.OfType(Of DVDEncode)().Any(Function(f) f.Visible)))
+            Dim dialog As DVDEncode = Read(Function() Application.OpenForms.OfType(Of DVDEncode)().First())
+            Run(Sub()
+                    dialog.driveList.Items.Add("X:\")
+                    dialog.driveList.SelectedItem = "X:\"
+                End Sub)
+            Assert.True(WaitUntil(Function() dialog.titleSelect.Enabled And dialog.titleSelect.Items.Count > 1, 20))
+            Assert.False(Read(Function() dialog.nodvdonoz.Visible))
+            Run(Sub()
+                    dialog.dvdname.Text = "Test DVD"
+                    dialog.titleSelect.SelectedItem = dialog.titleSelect.Items.Cast(Of String).Single(Function(t) t.Contains(" - 130s"))
+                End Sub)
+            Assert.True(WaitUntil(Function() dialog.goEncode.Enabled, 20))
+            AnswerDialog("OK")
+            Run(Sub() dialog.goEncode.PerformClick())
+            opened.Join()
+            Dim dvd As PluginBase.PluginBase.videoItem = Read(Function() CType(Row(form.downloadList, "Test DVD - Title 1").Tag, PluginBase.PluginBase.videoItem))
+            Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(dvd), 180))
+            Dim probe As New ProcessStartInfo("ffprobe", "-v error -select_streams v -show_entries stream=width,height:format=duration -of csv=p=0 """ & mdlDownloadManager.GetFinalPath(dvd) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            Dim info() As String = Process.Start(probe).StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal("320,180", info(0))
+            Assert.InRange(Val(info(1)), 110, 121)
+        Finally
+            Directory.Delete(folder, True)
+            File.Delete(title)
+        End Try
     End Sub
 End Class
