@@ -35,10 +35,17 @@ Public Class Client
         ClearCache()
         Dim updateThread As New Threading.Thread(Sub() Updates.CheckUpdates(False)) With {.IsBackground = True}
         updateThread.Start()
+        tmrAutomate.Start()
+    End Sub
+
+    ''' <summary>
+    ''' What calls back to the window through InvokeRequired starts once it is shown: under Mono InvokeRequired is
+    ''' False until Load has returned, so callbacks during Load would run on their worker threads.
+    ''' </summary>
+    Private Sub Client_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         RestoreQueues()
         messageServer = New clsMessageServer
         messageServer.StartServer()
-        tmrAutomate.Start()
     End Sub
 
     Private Sub Client_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
@@ -298,16 +305,21 @@ Public Class Client
 #End Region
 
 #Region "Tray and automate"
+    ' Set while a tray click restores the window: under Mono, Show() raises Resize with WindowState still Minimized.
+    Private restoringFromTray As Boolean
+
     Private Sub Client_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
-        If WindowState = FormWindowState.Minimized AndAlso Settings.minimizeToSystray Then
+        If WindowState = FormWindowState.Minimized AndAlso Settings.minimizeToSystray AndAlso Not restoringFromTray Then
             NotifyIcon.Visible = True
             Hide()
         End If
     End Sub
 
     Private Sub NotifyIcon_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles NotifyIcon.MouseClick
+        restoringFromTray = True
         Show()
         WindowState = FormWindowState.Normal
+        restoringFromTray = False
         Activate()
         NotifyIcon.Visible = Settings.showInSystray
     End Sub
