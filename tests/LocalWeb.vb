@@ -10,6 +10,8 @@ Public Class LocalWeb
     Public ReadOnly RangeHeaders As New List(Of String)
     ''' <summary>Milliseconds to wait after each 4 KiB sent, to keep a download running.</summary>
     Public Delay As Integer = 0
+    ''' <summary>Sends the files chunked, with no Content-Length.</summary>
+    Public Chunked As Boolean = False
     Private ReadOnly listener As New HttpListener
 
     Public Sub New()
@@ -68,7 +70,7 @@ Public Class LocalWeb
                 ctx.Response.StatusCode = 206
                 ctx.Response.AddHeader("Content-Range", "bytes " & start & "-" & (body.Length - 1) & "/" & body.Length)
             End If
-            ctx.Response.ContentLength64 = body.Length - start
+            If Chunked Then ctx.Response.SendChunked = True Else ctx.Response.ContentLength64 = body.Length - start
             Dim pos As Integer = start
             While pos < body.Length
                 Dim n As Integer = Math.Min(4096, body.Length - pos)

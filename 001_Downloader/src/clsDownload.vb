@@ -55,7 +55,10 @@ Public Class clsDownload
             Catch ex As Exception
             End Try
         Else
-            dlFile.Close()
+            ' Also before any start, or before the worker has opened the file: the worker then
+            ' sees userCancel and ends without downloading.
+            userCancel = True
+            If dlFile IsNot Nothing Then dlFile.Close()
             p_CallOnChange(p_CallData, UpdateProgressStatusType.DownloadCancelled, 0, Nothing)
         End If
     End Sub
@@ -85,8 +88,8 @@ Public Class clsDownload
     End Function
 
     Private Sub beginDataTransfer()
-        ' A finished download is never restarted by resume.
-        If completed Then Exit Sub
+        ' A finished or cancelled download is never restarted by resume.
+        If completed Or userCancel Then Exit Sub
         downloading = True
         Dim res As System.Net.HttpWebResponse = Nothing
         Try
@@ -101,7 +104,8 @@ Public Class clsDownload
 
             CheckFileStream()
             res = establishRequest()
-            If sizeOfData = -1 Then
+            ' A reply without a length (chunked) leaves the size unknown, -1.
+            If sizeOfData = -1 And res.ContentLength <> -1 Then
                 ' Total size is the remaining length plus the bytes on disk: 600 + 400 gives 1000.
                 ' If there is no range support, establishRequest has already reset currentSize to
                 ' 0.
@@ -119,10 +123,10 @@ Public Class clsDownload
                 ' Progress goes out on the first read and then every updateFreq + 1 reads.
                 If updateCounter < 0 Then
                     updateCounter = updateFreq
-                    ' This avoids dividing by zero when the length is unknown or empty.
+                    ' This avoids dividing by zero when the length is empty; an unknown length gives 0 %.
                     If sizeOfData = 0 Then sizeOfData = 1
                     Dim progress As dlProgressChanged
-                    Dim percent As Integer = CInt(currentSize / sizeOfData * 100)
+                    Dim percent As Integer = If(sizeOfData = -1, 0, CInt(currentSize / sizeOfData * 100))
                     progress = New dlProgressChanged(percent, currentSize, sizeOfData, speed)
                     If Not paused Then
                         p_CallOnChange(p_CallData, UpdateProgressStatusType.Downloading, percent, progress)
@@ -135,6 +139,7 @@ Public Class clsDownload
             Log("Download Thread is ending")
         Catch we As WebException
             ' The server rejects the range when the file on disk already has its full length.
+            If we.Response IsNot Nothing Then we.Response.Close()
             If we.Message.Contains("Requested Range Not Satisfiable") Then
                 Log("File already complete..")
                 completed = True
@@ -197,8 +202,10 @@ Public Class clsDownload
             Log("server does not allow range1111")
         End If
 
-        If res.ContentLength = currentSize Then
+        ' A whole file (no range honoured) as long as the one on disk: the file is already there.
+        If res.StatusCode <> HttpStatusCode.PartialContent And res.ContentLength = currentSize Then
             completed = True
+            res.Close()
             ' This exception only skips the transfer. The general catch swallows it, and Finally
             ' reports completion because completed is set.
             Throw New Exception
@@ -217,7 +224,8 @@ Public Class clsDownload
     End Function
 
     Private Sub checkDownloadComplete()
-        If sizeOfData = currentSize Then completed = True
+        ' With an unknown length the end of the stream, unless paused, is the end of the file.
+        If sizeOfData = currentSize Or (sizeOfData = -1 And Not paused) Then completed = True
     End Sub
 
     ''' <summary>

@@ -38,6 +38,17 @@ Public Class DownloadTests
             Assert.Equal(data, IO.File.ReadAllBytes(target))
         End Using
         IO.File.Delete(target)
+
+        ' a chunked reply has no length: the size stays unknown, the end of the stream completes it
+        statuses.Clear()
+        Using web As New LocalWeb With {.Chunked = True}
+            StartDownload(web, "http://videos.example/clip.flv")
+            Assert.True(WaitFor(UpdateProgressStatusType.DownloadComplete))
+            Assert.DoesNotContain(UpdateProgressStatusType.DownloadError, statuses)
+            Assert.Equal(0, lastProgress.percentage)
+            Assert.Equal(data, IO.File.ReadAllBytes(target))
+        End Using
+        IO.File.Delete(target)
     End Sub
 
     <Fact>
@@ -64,7 +75,18 @@ Public Class DownloadTests
 
     <Fact>
     Public Sub CancelErrorAndAlreadyCompleteAreReported()
+        ' a cancel before any start, and one right after the start (before the worker opened the file)
+        Dim idle As New Downloader.clsDownload("http://videos.example/clip.flv", AddressOf OnProgress, New videoItem With {.id = "clip"})
+        idle.CancelDownload()
+        Assert.True(WaitFor(UpdateProgressStatusType.DownloadCancelled))
         Using web As New LocalWeb With {.Delay = 20}
+            statuses.Clear()
+            StartDownload(web, "http://videos.example/clip.flv").CancelDownload()
+            Assert.True(WaitFor(UpdateProgressStatusType.DownloadCancelled))
+            Thread.Sleep(500)
+            Assert.DoesNotContain(UpdateProgressStatusType.Downloading, statuses)
+            IO.File.Delete(target)
+
             ' a cancelled download gives its connection back: two cancels leave none of the two open
             For i As Integer = 1 To 2
                 statuses.Clear()
@@ -82,6 +104,13 @@ Public Class DownloadTests
 
             statuses.Clear()
             IO.File.WriteAllBytes(target, data)
+            StartDownload(web, "http://videos.example/clip.flv")
+            Assert.True(WaitFor(UpdateProgressStatusType.DownloadComplete))
+            Assert.Equal(data, IO.File.ReadAllBytes(target))
+
+            ' half the file on disk: the range reply's length equals the bytes there, and the rest is still fetched
+            statuses.Clear()
+            IO.File.WriteAllBytes(target, data.Take(data.Length \ 2).ToArray())
             StartDownload(web, "http://videos.example/clip.flv")
             Assert.True(WaitFor(UpdateProgressStatusType.DownloadComplete))
             Assert.Equal(data, IO.File.ReadAllBytes(target))
