@@ -8,6 +8,9 @@ Public Class LocalWeb
     Public ReadOnly Pages As New Dictionary(Of String, Byte())
     Public ReadOnly Requests As New List(Of String)
     Public ReadOnly RangeHeaders As New List(Of String)
+    ''' <summary>Each request's query and body, in the order of Requests.</summary>
+    Public ReadOnly Queries As New List(Of String)
+    Public ReadOnly Bodies As New List(Of String)
     ''' <summary>Milliseconds to wait after each 4 KiB sent, to keep a download running.</summary>
     Public Delay As Integer = 0
     ''' <summary>Sends the files chunked, with no Content-Length.</summary>
@@ -49,6 +52,8 @@ Public Class LocalWeb
         SyncLock Requests
             Requests.Add(url)
             RangeHeaders.Add(ctx.Request.Headers("Range"))
+            Queries.Add(New Uri(raw).Query)
+            Bodies.Add(New IO.StreamReader(ctx.Request.InputStream).ReadToEnd())
         End SyncLock
         Dim body As Byte() = Nothing
         Try

@@ -175,7 +175,7 @@ Public Module PluginBase
             If item.EndsWith("Plugin.dll", StringComparison.CurrentCultureIgnoreCase) Then
                 'Get site name.
                 namePos = item.LastIndexOf("Site", StringComparison.CurrentCulture)
-                If (namePos) Then
+                If namePos >= 0 Then
                     nameLength = item.LastIndexOf("Plugin.dll", StringComparison.CurrentCultureIgnoreCase)
                     If (nameLength) Then
                         curName = item.Substring(namePos + 4, nameLength - namePos - 4).ToLower
@@ -212,9 +212,8 @@ Public Module PluginBase
     End Function
 
     Public Function getPluginVersion(ByVal site As String) As Version
-        Dim currentAssembly As Assembly
-        currentAssembly = Assembly.Load(IO.File.ReadAllBytes(mdlCommon.GetAppPath & "\plugins\Site" & site.ToLower.Trim & "Plugin.dll"))
-        Return currentAssembly.GetName.Version
+        ' Read from the file's metadata, without loading another copy of the assembly.
+        Return AssemblyName.GetAssemblyName(mdlCommon.GetAppPath & "\plugins\Site" & site.ToLower.Trim & "Plugin.dll").Version
     End Function
 
     Public Function getPlugin(ByVal site As String) As BasePlugin
@@ -228,10 +227,17 @@ Public Module PluginBase
         End If
 
 
-        Dim currentAssembly As Assembly
-        ' Loading from bytes leaves the dll file unlocked, but every call loads another copy of
-        ' the assembly, so callers should keep the returned plugin rather than call this per item.
-        currentAssembly = Assembly.Load(IO.File.ReadAllBytes(mdlCommon.GetAppPath & "\plugins\Site" & site.ToLower.Trim & "Plugin.dll"))
+        Dim currentAssembly As Assembly = Nothing
+        ' Loading from bytes leaves the dll file unlocked. Each load adds another copy of the
+        ' assembly to the process, so each plugin is loaded once and kept; every call still gets a
+        ' new instance.
+        Static loadedPlugins As New Dictionary(Of String, Assembly)
+        SyncLock loadedPlugins
+            If Not loadedPlugins.TryGetValue(site, currentAssembly) Then
+                currentAssembly = Assembly.Load(IO.File.ReadAllBytes(mdlCommon.GetAppPath & "\plugins\Site" & site.ToLower.Trim & "Plugin.dll"))
+                loadedPlugins(site) = currentAssembly
+            End If
+        End SyncLock
         Dim currentPlugin As BasePlugin
         ' The last argument makes the class lookup ignore case, so the lowercased site name still
         ' matches. An unknown class gives Nothing, and callers then fail when they use the plugin.
@@ -254,8 +260,9 @@ Public Module PluginBase
         'Use WebRequest instead of Inet.
         Dim myWebRequest As HttpWebRequest = DirectCast(WebRequest.Create(url), HttpWebRequest)
         ' Redirects are followed by default, so ResponseUri is the final address.
-        Dim response As WebResponse = myWebRequest.GetResponse
-        Return response.ResponseUri.ToString
+        Using response As WebResponse = myWebRequest.GetResponse
+            Return response.ResponseUri.ToString
+        End Using
     End Function
 
     Public Function getWebFileExists(ByVal url As String) As Boolean
@@ -263,7 +270,7 @@ Public Module PluginBase
             'Use HTTPWebRequest instead of GetHeaders due to authentication stuff.
             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(url), HttpWebRequest)
             ' Any failure, including a non-success status or a timeout, gives False.
-            request.GetResponse()
+            request.GetResponse().Close()
             Return True
         Catch
             Return False
@@ -321,14 +328,16 @@ Public Module PluginBase
         If subject = "" Then Return ""
         ' For example, subject "id=42&x", begin "id=" and endto "&" give begpos 3, endpos 5 and
         ' the result "42".
+        ' A missing begin gives "".
+        If subject.IndexOf(begin) = -1 Then Return ""
         Dim begpos As Integer = subject.IndexOf(begin) + begin.Length
         Dim endpos As Integer
         If endto = "" Then
             endpos = subject.Length
         Else
             ' endto is searched from begpos + 1, so an endto starting right at begpos is not found
-            ' there. This overload has no Try, so bad positions throw to the caller.
-            endpos = subject.IndexOf(endto, begpos + 1)
+            ' there; a begin at the very end leaves no room, which counts as not found.
+            endpos = If(begpos < subject.Length, subject.IndexOf(endto, begpos + 1), -1)
         End If
         Dim dist As Integer = endpos - begpos
         ' A negative distance means endto was not found after begin.
@@ -344,7 +353,9 @@ Public Module PluginBase
         'Checks and returns whatever is between begin and endto starting searching at position startAt.
         If subject = "" Then Return ""
         Try
-            ' A startAt outside the subject throws, and the Catch turns that into "".
+            ' A startAt outside the subject throws, and the Catch turns that into "". A missing begin
+            ' gives "".
+            If subject.IndexOf(begin, startAt) = -1 Then Return ""
             Dim begpos As Integer = subject.IndexOf(begin, startAt) + begin.Length
             Dim endpos As Integer
             If endto = "" Then
@@ -479,7 +490,7 @@ Public Module PluginBase
 
     Public Function getFromVD(ByVal url As String) As String
         Dim vURL As String = "http://videodownloader.net/get/?url="
-        vURL &= url
+        vURL &= Uri.EscapeDataString(url)
         Dim page As String = GetURL(vURL)
         Dim result As String
         If page <> "" Then
@@ -497,7 +508,7 @@ Public Module PluginBase
         Dim result As String = ""
         Try
             Dim vURL As String = "http://megaupload.net/keepvid.php"
-            Dim post As String = "url=" & PluginBase.GetHTMLEncoding(url)
+            Dim post As String = "url=" & Uri.EscapeDataString(url)
 
             Dim Webclient As WebClient = New WebClient()
             Dim Data As Byte()

@@ -70,6 +70,7 @@ Public Module mdlWeb
             End If
         Catch ex As Exception
             ' Any failure returns "", the same as an empty page.
+            Log("GetURLCache : " & ex.ToString)
             Return ""
         End Try
     End Function
@@ -110,12 +111,11 @@ Public Module mdlWeb
             client.Headers.Add(System.Net.HttpRequestHeader.AcceptEncoding, "gzip")
         End If
         client.Headers.Add(System.Net.HttpRequestHeader.AcceptEncoding, "gzip")
-        client.Headers.Add(System.Net.HttpRequestHeader.UserAgent, "User-Agent: Mozilla/5.0 (Windows; U; Windows NT 5.1; rv:1.7.3)")
+        client.Headers.Add(System.Net.HttpRequestHeader.UserAgent, "Mozilla/5.0 (Windows; U; Windows NT 5.1; rv:1.7.3)")
         Try
             Log("BaseFunctions GetURL: Ready to download: " & Url)
             holder = client.DownloadData(Url)
-            ' This searches the whole header text for "gzip", not just Content-Encoding.
-            If client.ResponseHeaders.ToString.Contains("gzip") Then
+            If String.Concat(client.ResponseHeaders(System.Net.HttpResponseHeader.ContentEncoding)).Contains("gzip") Then
                 holder = GetFromGZIP(New MemoryStream(holder))
             End If
             ret = EncodingUsed.GetString(holder)
@@ -124,8 +124,8 @@ Public Module mdlWeb
             Log("BaseFunctions GetURL: Could not Download: " & ex.Message)
         End Try
         ' On a failed download ret is still "", and WriteCache skips it, so no empty cache file is
-        ' written.
-        WriteCache(Url, ret)
+        ' written. A reply to a cookie or post is not cached: a plain request may get another page.
+        If cookie = "" And post = "" Then WriteCache(Url, ret)
 
         Return ret
     End Function
