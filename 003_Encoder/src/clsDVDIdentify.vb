@@ -79,7 +79,8 @@ Public Class clsDVDIdentify
             identifyProc.StartInfo.FileName = identify
             identifyProc.StartInfo.UseShellExecute = False
             identifyProc.StartInfo.RedirectStandardOutput = True
-            identifyProc.StartInfo.RedirectStandardError = True
+            ' Standard error is not read, so it is not redirected: a full pipe would stop the player.
+            identifyProc.StartInfo.RedirectStandardError = False
 
 
             'Unset this in unsetKillDVDInfo()
@@ -104,7 +105,10 @@ Public Class clsDVDIdentify
         Return info
     End Function
     Private Shared Sub setupKillDVDInfo()
+        ' A timer left armed by a failed run is dropped, so it cannot kill a later run's process.
+        If Not killTimer Is Nothing Then killTimer.Dispose()
         killTimer = New System.Timers.Timer(20000)
+        killTimer.AutoReset = False
         killTimer.Start()
         AddHandler killTimer.Elapsed, AddressOf killDVDInfo
     End Sub

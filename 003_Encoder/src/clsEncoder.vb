@@ -165,7 +165,11 @@ Public Class clsEncoder
 
 
         CurProc.Start()
-        CurProc.PriorityClass = ProcessPriorityClass.BelowNormal
+        Try
+            ' Fails when the tool has already exited, for example on an unreadable input.
+            CurProc.PriorityClass = ProcessPriorityClass.BelowNormal
+        Catch ex As Exception
+        End Try
         Log("Encoder : Started program process with arguments : ")
         Log(vbNewLine & "Encoder : Arguments : " & args)
         ' Both streams feed CheckLastLine, since ffmpeg reports its progress on stderr.
@@ -263,11 +267,13 @@ Public Class clsEncoder
             p_Call(p_param, PluginBase.PluginBase.UpdateProgressStatusType.EncodeCancelled, 0, e)
             Exit Sub
         End If
-        ' Failure is judged only by a missing or empty temp file, not by exit code.
-        If System.IO.File.Exists(gTempFile) = False Then
+        ' Failure is judged only by a missing or empty output of this step, not by exit code. The
+        ' second step writes the final file; gTempFile still names its input.
+        Dim stepOutput As String = If(curEncoder = UsingEncoder.stepEncodeffMpeg, gToFile, gTempFile)
+        If System.IO.File.Exists(stepOutput) = False Then
             encodeError = True
         Else
-            If FileLen(gTempFile) = 0 Then encodeError = True
+            If FileLen(stepOutput) = 0 Then encodeError = True
         End If
         If curEncoder = UsingEncoder.stepEncodeffMpeg Then
             ' In the second step gTempFile still names the mencoder intermediate, which is removed
@@ -280,6 +286,8 @@ Public Class clsEncoder
             ' as an error.
             If curEncoder = UsingEncoder.ffmpeg Then
                 Log("Encoder : Ffmpeg failed, trying mencoder")
+                ' An empty output left by ffmpeg would block the final move.
+                DeleteToFile()
                 curEncoder = UsingEncoder.stepEncodeMencoder
                 gTempFile = gToFile & "step"
                 EncodeGeneral(gFromFile, gTempFile, gTitle, gFormat)

@@ -37,6 +37,7 @@ Public Class clsIdentify
         FileName = GetAppPath() & "\mplayer\mplayer.exe"
         StartArgs = mdlSettings.getMplayerArgs(inFile)
 
+        If CurProc IsNot Nothing Then CurProc.Dispose()
         CurProc = New Process
         CurProc.StartInfo.CreateNoWindow = True
         ' Without this the Exited event never fires, so IdentifyFile would never be raised.
@@ -69,12 +70,15 @@ Public Class clsIdentify
     End Sub
 
     Private Sub CheckLastLine(ByVal LastLine As String)
-        ' Case-insensitive match anywhere in the line. A later match overwrites an earlier one.
-        If InStr(LastLine, "ID_DEMUXER", CompareMethod.Text) <> 0 Then
-            ' Example: "ID_DEMUXER=lavf" gives "avf".
-            retFormat = Right(LastLine, 3)
-        End If
-        CurProcOutput = CurProcOutput & vbCrLf & LastLine
+        ' Both streams' handlers call this on their own threads.
+        SyncLock Me
+            ' Case-insensitive match anywhere in the line. A later match overwrites an earlier one.
+            If InStr(LastLine, "ID_DEMUXER", CompareMethod.Text) <> 0 Then
+                ' Example: "ID_DEMUXER=lavf" gives "avf".
+                retFormat = Right(LastLine, 3)
+            End If
+            CurProcOutput = CurProcOutput & vbCrLf & LastLine
+        End SyncLock
     End Sub
     Private Sub CurProc_ErrorDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles CurProc.ErrorDataReceived
         ' e.Data is Nothing when the stream closes. That only appends a blank line.
@@ -83,7 +87,9 @@ Public Class clsIdentify
     End Sub
 
     Private Sub CurProc_Exited(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurProc.Exited
-        ' Sends an empty string if no ID_DEMUXER line was seen.
+        ' Waits for the lines still queued for the readers. Sends an empty string if no ID_DEMUXER
+        ' line was seen.
+        CType(sender, Process).WaitForExit()
         RaiseEvent IdentifyFile(retFormat)
     End Sub
     Private Sub CurProc_OutputDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles CurProc.OutputDataReceived

@@ -60,16 +60,29 @@ Public Class EncoderTests
     End Sub
 
     <Fact>
-    Public Sub AFailedFfmpegStepFallsBackToMencoder()
+    Public Sub AFailedFfmpegStepFallsBackToMencoderAndAFailedSecondStepIsAnError()
         Dim broken As mdlSettings.EncoderProfile = mdlSettings.getProfile("default,mpeg4,16:9")
-        broken.internalName = "broken-ffmpeg"
-        broken.ffMpegArgs = "-no-such-option ""[INPUT_FILE]"" ""[OUTPUT_FILE]"""
         broken.stepFfMpegArgs = ""
+        ' ffmpeg failing with no output, and ffmpeg leaving an empty output
+        For Each args As String In {"-no-such-option ""[INPUT_FILE]"" ""[OUTPUT_FILE]""", "-y -i ""[INPUT_FILE]"" -frames:v 0 -an -f rawvideo ""[OUTPUT_FILE]"""}
+            statuses.Clear()
+            broken.internalName = args
+            broken.ffMpegArgs = args
+            mdlSettings.GetProfileList().Add(broken)
+            Encode(Clip, args)
+            Assert.Equal(UpdateProgressStatusType.EncodeComplete, Ended())
+            Assert.True(New IO.FileInfo(IO.Path.Combine(dir, "out.mp4")).Length > 0)
+            Assert.False(IO.File.Exists(IO.Path.Combine(dir, "out.mp4step")))
+        Next
+
+        ' mencoder, then an ffmpeg step that writes nothing
+        statuses.Clear()
+        broken.internalName = "broken-step"
+        broken.ffMpegArgs = ""
+        broken.stepFfMpegArgs = "-no-such-option ""[INPUT_FILE]"" ""[OUTPUT_FILE]"""
         mdlSettings.GetProfileList().Add(broken)
-        Encode(Clip, "broken-ffmpeg")
-        Assert.Equal(UpdateProgressStatusType.EncodeComplete, Ended())
-        Assert.True(New IO.FileInfo(IO.Path.Combine(dir, "out.mp4")).Length > 0)
-        Assert.False(IO.File.Exists(IO.Path.Combine(dir, "out.mp4step")))
+        Encode(Clip, "broken-step")
+        Assert.Equal(UpdateProgressStatusType.EncodeError, Ended())
         IO.Directory.Delete(dir, True)
     End Sub
 
