@@ -387,6 +387,7 @@ Public Class DVDEncode
 
     Private Sub ResetPlayback()
         btnPause.Visible = False
+        If CurProc IsNot Nothing Then CurProc.Dispose()
         CurProc = Nothing
     End Sub
 

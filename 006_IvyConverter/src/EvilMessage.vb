@@ -42,7 +42,10 @@ Public Class EvilMessage
 
         Try
 
-            Dim tHeight As Integer = CreateGraphics().MeasureString(FormMessage, lblMessage.Font, lblMessage.Width).Height
+            Dim tHeight As Integer
+            Using g As Graphics = CreateGraphics()
+                tHeight = g.MeasureString(FormMessage, lblMessage.Font, lblMessage.Width).Height
+            End Using
             ' Only grows: e.g. measured 50 against 31 pads to 55, moving everything down 24.
             If tHeight > lblMessage.Height Then tHeight += 5 Else tHeight = lblMessage.Height
             Dim sizeChange As Integer = tHeight - lblMessage.Height

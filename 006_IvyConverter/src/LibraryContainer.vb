@@ -32,10 +32,13 @@ Public Class LibraryContainer
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub Clear()
-        For Each item As Control In Me.itemPanel.Controls
-            item.Dispose()
+        ' A copy is walked, as each disposed item leaves the panel's collection. The "No Videos"
+        ' label is kept, and put back after the panel is cleared.
+        For Each item As Control In Me.itemPanel.Controls.Cast(Of Control).ToArray()
+            If item IsNot noVideos Then item.Dispose()
         Next
         itemPanel.Controls.Clear()
+        itemPanel.Controls.Add(noVideos)
         ' Resetting the cursor makes the next AddControl start at the top left.
         lastTop = 0
         lastLeft = 0

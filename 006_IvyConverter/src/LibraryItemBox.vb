@@ -43,6 +43,7 @@ Public Class LibraryItemBox
     End Sub
 
     Public Sub resetBorder()
+        If borderColour IsNot Nothing Then borderColour.Dispose()
         borderColour = New Pen(Color.FromArgb(42, 42, 42))
         borderWidth = 1
         Me.Refresh()
@@ -51,6 +52,7 @@ Public Class LibraryItemBox
     Public Sub clickBorder()
         ' Taking focus first lets a later LostFocus reset the border.
         Me.Focus()
+        If borderColour IsNot Nothing Then borderColour.Dispose()
         borderColour = New Pen(Color.FromArgb(67, 135, 232))
         borderWidth = 3
         Me.Refresh()
@@ -207,15 +209,14 @@ Public Class LibraryItemBox
         myResult = MessageBox.Show("Are you sure you wish to delete this video from the library AND the computer?" & vbCrLf & vbCrLf & "You will not be able to recover this file once it has been deleted.", "Remove File", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
 
         If myResult = Windows.Forms.DialogResult.Yes Then
-            ' The entry is removed and the event raised before the delete, so a failed delete
-            ' leaves the file on disk but gone from the library.
-            Call updateLibraryRemove(CStr(Me.Tag))
-            RaiseEvent reshufflePlease()
-
+            ' The entry is removed and the event raised after the delete, so a failed delete
+            ' leaves the file listed.
             Try
                 If IO.File.Exists(CStr(Me.Tag)) Then
                     IO.File.Delete(CStr(Me.Tag))
                 End If
+                Call updateLibraryRemove(CStr(Me.Tag))
+                RaiseEvent reshufflePlease()
             Catch ex As Exception
                 MessageBox.Show("There was an error while trying to delete the file : " & ex.Message, "Error Deleting File", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try

@@ -64,6 +64,7 @@ Public Class LibraryMain
         repopulate(page.currentPage)
     End Sub
     Private Sub libraryView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles libraryView.DragEnter
-        e.Effect = DragDropEffects.Link
+        ' Only files are taken; other data is refused, so it is never dropped.
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Link Else e.Effect = DragDropEffects.None
     End Sub
 End Class

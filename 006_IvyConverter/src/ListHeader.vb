@@ -95,6 +95,7 @@ Public Class ListHeader
 
         ' Get the text width of the string
         Dim textSize As SizeF = g.MeasureString(buttonText, Me.Font)
+        g.Dispose()
 
         ' Stored as Integer so Resize can rebuild the rectangle without a Graphics object.
         gButtonType.textWidth = textSize.Width
@@ -257,7 +258,9 @@ Public Class ListHeader
         e.Graphics.DrawImage(headerBack, 0, 0, Me.ClientSize.Width * 2, Me.ClientSize.Height)
 
         ' Draw background
-        e.Graphics.DrawRectangle(New Pen(Me.BackColor), 0, 0, Me.ClientSize.Width - 1, Me.ClientSize.Height - 1)
+        Using backPen As New Pen(Me.BackColor)
+            e.Graphics.DrawRectangle(backPen, 0, 0, Me.ClientSize.Width - 1, Me.ClientSize.Height - 1)
+        End Using
 
         ' Draw the foreground images
         ' Run through the global buttonCollection, and draw each individual button and its label
@@ -316,6 +319,7 @@ Public Class ListHeader
             strLoc.Y = cButton.drawRect.Y + 1
             strLoc.Height = cButton.drawRect.Height
             e.Graphics.DrawString(cButton.Text, Me.Font, strBrush, strLoc)
+            strBrush.Dispose()
 
             ' Draw right side of the button
             x += i

@@ -128,7 +128,8 @@ Public Class Options
 
         Me.PSPNumberStart.Value = Settings.PSPRenameNumber
         ' Version lookups run on a separate thread so Load is not held up by them; each result
-        ' reaches the list through AddToList.
+        ' reaches the list through AddToList, emptied first for a second load of this form.
+        Me.lstVersions.Items.Clear()
         lV = New Thread(AddressOf Me.LoadVersions)
         lV.Start()
 
@@ -157,18 +158,23 @@ Public Class Options
 
     Private Sub LoadVersions()
         Dim AddDel As AddToListType = AddressOf Me.AddToList
-        AddDel.Invoke("Ivy Converter Main", Application.ProductVersion.ToString)
-        AddDel.Invoke("Encoder", GetDLLVersion("Encoder.dll").ToString)
-        AddDel.Invoke("Downloader", GetDLLVersion("Downloader.dll").ToString)
-        AddDel.Invoke("PluginBase", GetDLLVersion("PluginBase.dll").ToString)
-        AddDel.Invoke("Settings", GetDLLVersion("Settings.dll").ToString)
-        AddDel.Invoke("VideoOutput", GetDLLVersion("VideoOutput.dll").ToString)
+        ' A window closed meanwhile makes the Invoke in AddToList throw; the lookups then stop.
+        Try
+            AddDel.Invoke("Ivy Converter Main", Application.ProductVersion.ToString)
+            AddDel.Invoke("Encoder", GetDLLVersion("Encoder.dll").ToString)
+            AddDel.Invoke("Downloader", GetDLLVersion("Downloader.dll").ToString)
+            AddDel.Invoke("PluginBase", GetDLLVersion("PluginBase.dll").ToString)
+            AddDel.Invoke("Settings", GetDLLVersion("Settings.dll").ToString)
+            AddDel.Invoke("VideoOutput", GetDLLVersion("VideoOutput.dll").ToString)
 
-        For Each PName As String In PluginBase.PluginBase.getPluginList(False)
-            ' The DLL path is built from the plugin name; for a name "Foo" it becomes
-            ' plugins\siteFooplugin.dll.
-            AddDel.Invoke("Plugin : " & PName, GetDLLVersion("plugins\site" & PName & "plugin.dll").ToString)
-        Next
+            For Each PName As String In PluginBase.PluginBase.getPluginList(False)
+                ' The DLL path is built from the plugin name; for a name "Foo" it becomes
+                ' plugins\siteFooplugin.dll.
+                AddDel.Invoke("Plugin : " & PName, GetDLLVersion("plugins\site" & PName & "plugin.dll").ToString)
+            Next
+        Catch ex As Exception
+            Log("Options versions : " & ex.Message)
+        End Try
     End Sub
 #End Region
 #End Region
@@ -444,6 +450,7 @@ Public Class Options
         time = time Mod 24
 
         Settings.AutomateTime = time
+        madeAChange = True
     End Sub
 
     Private Sub automateTime_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles automateTime.ValueChanged

@@ -24,6 +24,8 @@ Public Class Plugins
     Dim curPlugins As Collection
 
     Private Sub Plugins_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Only a user's close hides the form; the program's exit or the session's end closes it.
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         e.Cancel = True
         Me.Hide()
     End Sub
@@ -64,9 +66,10 @@ Public Class Plugins
 
         Dim tmpUpd As UpdateComponent
 
+        ' Created first, so a failed fetch still leaves an empty list to show.
+        newPlugins = New Collection
         Try
             UpdFile = GetUpdateFile
-            newPlugins = New Collection
             UpdFile = GetUpdateFile
             For Each tmpUpd In UpdFile.updateComponents
                 If CheckNewPlugin(tmpUpd) = True Then
@@ -108,7 +111,7 @@ Public Class Plugins
             lstInstalled.Items.Add("[Restart to remove] " & lstInstalled.SelectedItem.ToString)
             lstInstalled.Items.Remove(lstInstalled.SelectedItem)
         Catch ex As Exception
-
+            MsgBox("The plugin could not be set to be removed: " & ex.Message, MsgBoxStyle.Exclamation, "Uninstall Failed")
         End Try
     End Sub
 
@@ -138,7 +141,9 @@ Public Class Plugins
                 Next
                 File.WriteAllText(Path.Combine(GetAppPath, "updater.inf"), tmpUpd)
             Catch ex As Exception
-
+                ' Nothing was queued, so the plugin is not shown as installed.
+                MsgBox("The plugin could not be installed: " & ex.Message, MsgBoxStyle.Exclamation, "Install Failed")
+                Return
             End Try
             lstNew.Items.Add("[Installed, restart to use] " & lstNew.SelectedItem)
             lstNew.Items.Remove(lstNew.SelectedItem)
@@ -149,9 +154,15 @@ Public Class Plugins
         End Try
     End Sub
     Dim WithEvents downloadPlugin As WebClient
+    ''' <summary>The failure of the last plugin download, which UpdComponent throws; Nothing when it worked.</summary>
+    Dim downloadError As Exception
+    Dim downloadDone As Boolean
     Private Sub downloadPlugin_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles downloadPlugin.DownloadFileCompleted
         progInstall.Value = 100
         progInstall.Visible = False
+        downloadError = e.Error
+        If e.Cancelled And e.Error Is Nothing Then downloadError = New OperationCanceledException
+        downloadDone = True
     End Sub
     Private Sub downloadPlugin_DownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs) Handles downloadPlugin.DownloadProgressChanged
         progInstall.Refresh()
@@ -165,13 +176,20 @@ Public Class Plugins
 
         downloadPlugin = New WebClient
 
+        downloadDone = False
         downloadPlugin.DownloadFileAsync(New Uri(tempUpdate.remoteURL), GetPathInsideAppPath(tempUpdate.localFile))
         grpInstall.Enabled = False
-        While downloadPlugin.IsBusy
+        ' The completed event can follow the end of IsBusy, and it carries the result.
+        While downloadPlugin.IsBusy Or Not downloadDone
             Application.DoEvents()
             System.Threading.Thread.Sleep(20)
         End While
         grpInstall.Enabled = True
+        If downloadError IsNot Nothing Then
+            ' A failed download can leave its file behind, which the plugin list would then load.
+            File.Delete(GetPathInsideAppPath(tempUpdate.localFile))
+            Throw downloadError
+        End If
     End Sub
 
     Private Function GetPathInsideAppPath(ByVal relativePath As String) As String

@@ -36,6 +36,7 @@ Public Class Preview
             mplayerArgs = ""
             mplayerPath = Application.StartupPath & "\mplayer\mplayer.exe"
             mplayerArgs = GetMplayerArgs(File, picMovie.Handle)
+            If CurProc IsNot Nothing Then CurProc.Dispose()
             CurProc = New Process
             CurProc.StartInfo.CreateNoWindow = True
             CurProc.EnableRaisingEvents = True
@@ -82,10 +83,15 @@ Public Class Preview
 
     Private Sub Preview_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If CurProc Is Nothing Then Exit Sub
-        If Not CurProc.HasExited Then
-            CurProc.StandardInput.Write("quit 1")
-            CurProc.Kill()
-        End If
+        ' HasExited throws for a player that never started, for example when it is missing.
+        Try
+            If Not CurProc.HasExited Then
+                CurProc.StandardInput.Write("quit 1")
+                CurProc.Kill()
+            End If
+        Catch ex As Exception
+            Log("Preview closing : " & ex.Message)
+        End Try
     End Sub
 
     Private Sub Preview_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

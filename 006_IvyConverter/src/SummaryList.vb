@@ -136,7 +136,7 @@ Public Class SummaryList
             End If
 
             If lastOver <> 7 Then
-                e.Graphics.DrawImage(imageImportURL, 1, 113, imageImportURL.Width, imageImportURLOver.Height)
+                e.Graphics.DrawImage(imageImportURL, 1, 113, imageImportURL.Width, imageImportURL.Height)
             Else
                 e.Graphics.DrawImage(imageImportURLOver, 1, 113, imageImportURLOver.Width, imageImportURLOver.Height)
             End If

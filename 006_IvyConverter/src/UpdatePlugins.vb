@@ -99,7 +99,13 @@ Public Class UpdatePlugins
         Handles dlPlugin.DownloadFileCompleted
 
         Dim updateu As Updates.UpdateComponent = Wizard.newPlugins.Item(curItem)
-        updateLog = updateLog & vbNewLine & updateu.updateLine
+        ' A failed or cancelled download queues nothing and its file is removed, so no broken
+        ' plugin is installed or loaded.
+        If e.Error Is Nothing And Not e.Cancelled Then
+            updateLog = updateLog & vbNewLine & updateu.updateLine
+        Else
+            File.Delete(Path.Combine(GetAppPath, updateu.localFile))
+        End If
 
         progOverall.Tag += 100
         progOverall.Value = progOverall.Tag

@@ -232,9 +232,10 @@ Public Class Wizard
     Private Sub btnAutomaticGuess_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAutomaticGuess.Click
         Try
             Me.Cursor = Cursors.WaitCursor
-            Dim client As New System.Net.WebClient
             Dim sTime As DateTime = Now
-            client.DownloadData("http://video.google.com/videoranking")
+            Using client As New System.Net.WebClient
+                client.DownloadData("http://video.google.com/videoranking")
+            End Using
             ' For example, a download taking 7200 ms picks index 1 (average). If it fails, the
             ' current choice is kept.
             Dim eTime As Long = Now.Subtract(sTime).TotalMilliseconds
@@ -294,9 +295,10 @@ Public Class Wizard
     ''' This runs on a worker thread. Finally always enables the list, even after a failed fetch.
     ''' </summary>
     Private Sub CheckForNewPlugins()
+        ' Created first, so a failed fetch still leaves an empty list to show.
+        newPlugins = New Collection
         Try
             Dim myUpdate As UpdateFile = GetUpdateFile()
-            newPlugins = New Collection
             Dim u As UpdateFile = GetUpdateFile()
             For Each comp As UpdateComponent In u.updateComponents
                 If CheckNewPlugin(comp) Then

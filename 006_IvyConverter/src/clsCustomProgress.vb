@@ -20,6 +20,7 @@ Public Class clsCustomProgress
             Dim x As Single = CSng(Me.Width / 2 - len.Width / 2)
             Dim y As Single = CSng(Me.Height / 2 - len.Height / 2)
             g.DrawString(text, Me.Font, Brushes.Black, x, y)
+            g.Dispose()
         End If
     End Sub
 #End Region

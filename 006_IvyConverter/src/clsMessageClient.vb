@@ -7,10 +7,10 @@ Public Class clsMessageClient
     ''' port is stored, because GetPort then returns 0 and the connect fails.
     ''' </summary>
     Public Function SendMessage(ByVal Msg As String)
+        Dim client As New TcpClient
         Try
             Dim Port = GetPort()
             Dim serverEndPoint As New IPEndPoint(IPAddress.Loopback, CInt(Port))
-            Dim client As New TcpClient
             client.Connect(serverEndPoint)
             Dim networkStream As NetworkStream = client.GetStream
             If networkStream.CanWrite And networkStream.CanRead Then
@@ -24,17 +24,20 @@ Public Class clsMessageClient
             client.Close()
         Catch ex As Exception
             SendMessage = False
+        Finally
+            client.Close()
         End Try
     End Function
 
     Public Function GetPort() As Long
         Dim OurSubKey As String = "Software\Ivy"
-        Dim Reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(OurSubKey, True)
+        Dim Reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(OurSubKey, True)
         If Reg Is Nothing Then
-            Reg = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(OurSubKey)
+            Reg = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(OurSubKey)
         End If
 
         ' A missing value reads as 0.
         GetPort = Val(Reg.GetValue("MessagePort", 0))
+        Reg.Close()
     End Function
 End Class

@@ -45,10 +45,12 @@ Public Class clsMessageServer
                 End If
             End Try
         End While
+        ' No port could be bound: there is no listener to poll and no port to store.
+        If Port > 55570 Then Exit Sub
         p_Thread = New Thread(AddressOf GetConnections)
         p_Thread.Start()
-        ' The port is stored under LocalMachine so that clsMessageClient can find it; this needs
-        ' write access to that hive.
+        ' The port is stored under CurrentUser, which a standard user may write, so that
+        ' clsMessageClient can find it.
         WritePortUsed(Port)
     End Sub
 
@@ -110,10 +112,11 @@ Public Class clsMessageServer
 
     Private Sub WritePortUsed(ByVal Port As Long)
         Dim OurSubKey As String = "Software\Ivy"
-        Dim Reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(OurSubKey, True)
+        Dim Reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(OurSubKey, True)
         If Reg Is Nothing Then
-            Reg = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(OurSubKey)
+            Reg = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(OurSubKey)
         End If
         Reg.SetValue("MessagePort", Port.ToString)
+        Reg.Close()
     End Sub
 End Class

@@ -3,8 +3,8 @@ Partial Module mdlAutomate
     Private currentRule As ProjectSettings.Settings.automateRule
 
     ''' <summary>
-    ''' currentRun refers to the settings collection itself, so removing rules below also removes
-    ''' them from automateRules.
+    ''' Each read of automateRules builds a new collection, so removing rules below from
+    ''' currentRun leaves the stored rules as they are.
     ''' </summary>
     Public Sub RunAutomates()
         currentRun = ProjectSettings.Settings.automateRules

@@ -187,11 +187,13 @@ Public Module mdlDownloadManager
 
         'add extension (e.g. .flv)
         Try
-            ' File.Move throws when the target exists, so an old copy is deleted first. Errors are
-            ' ignored, and the path below still gets the extension.
+            ' File.Move throws when the target exists, so an old copy is deleted first. On an error
+            ' nothing is recorded or added to the library.
             If IO.File.Exists(fullFilenameTemp & "." & vItem.fileExt) Then IO.File.Delete(fullFilenameTemp & "." & vItem.fileExt)
             IO.File.Move(fullFilenameTemp, fullFilenameTemp & "." & vItem.fileExt)
         Catch ex As Exception
+            mdlLog.Log("Renaming the encoded file failed : " & ex.ToString)
+            Exit Sub
         End Try
 
         fullFilenameTemp = fullFilenameTemp & "." & vItem.fileExt
@@ -209,9 +211,9 @@ Public Module mdlDownloadManager
     Public Function IsDownloaded(ByVal vItem As PluginBase.PluginBase.videoItem) As Boolean
         LoadDLList()
 
-        ' Each record is written as a line break followed by "UniqueID;path", so this matches any
-        ' record that starts with the ID, ignoring case.
-        If InStr(dlList, vbCrLf & vItem.UniqueID, CompareMethod.Text) > 0 Then Return True
+        ' Each record is written as a line break followed by "UniqueID;path", so this matches the
+        ' record of the ID up to its separator, ignoring case.
+        If InStr(dlList, vbCrLf & vItem.UniqueID & ";", CompareMethod.Text) > 0 Then Return True
 
         Return False
     End Function
@@ -224,7 +226,7 @@ Public Module mdlDownloadManager
 
                 ' This returns everything after the first ";" of the first matching line, so a
                 ' path containing ";" stays whole. It returns "" when nothing matches.
-                If itm <> "" And itm.StartsWith(vItem.UniqueID) Then
+                If itm <> "" And itm.StartsWith(vItem.UniqueID & ";") Then
                     i = itm.IndexOf(";")
                     If i > 0 Then
                         Return itm.Substring(i + 1)

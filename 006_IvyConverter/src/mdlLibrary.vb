@@ -259,8 +259,9 @@ Module mdlLibrary
         Dim name = System.IO.Path.GetFileNameWithoutExtension(file)
         Try
             ' "Song Title - abc123" gives "Song Title". A name without " - " followed by letters
-            ' or digits gives an empty name.
-            name = System.Text.RegularExpressions.Regex.Match(name, "([^\.]+)\s\-\s[A-Za-z0-9]+").Groups.Item(1).Value
+            ' or digits keeps the file name.
+            Dim titleMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(name, "([^\.]+)\s\-\s[A-Za-z0-9]+")
+            If titleMatch.Success Then name = titleMatch.Groups.Item(1).Value
         Catch ex As Exception
         End Try
 
@@ -310,6 +311,7 @@ Module mdlLibrary
             Application.DoEvents()
             System.Threading.Thread.Sleep(10)
         Loop
+        Process.Dispose()
         ' check the filesize
         Try
             ' An empty PNG is deleted, but its path is still returned and stored.
@@ -336,12 +338,17 @@ Module mdlLibrary
         Process.StartInfo.FileName = path
         Process.StartInfo.UseShellExecute = False
         Process.StartInfo.RedirectStandardOutput = True
-        Process.StartInfo.RedirectStandardError = True
+        ' Standard error is not read, so it is not redirected: a full pipe would stop the player.
+        Process.StartInfo.RedirectStandardError = False
         Process.Start()
 
-        Process.PriorityClass = ProcessPriorityClass.BelowNormal
+        Try
+            Process.PriorityClass = ProcessPriorityClass.BelowNormal
+        Catch ex As Exception
+        End Try
 
         data = Process.StandardOutput.ReadToEnd()
+        Process.Dispose()
         ' mplayer's -identify output includes ID_LENGTH=<seconds>. If that line is absent, an
         ' empty string is returned.
         dur = System.Text.RegularExpressions.Regex.Match(data, "ID_LENGTH=([\d\.]*)").Groups.Item(1).Value

@@ -121,7 +121,8 @@ Module mdlListFunctions
                 tmpName = vItem.name.Trim()
             End If
 
-            internalListAdd(tmpItemStatus, tmpName, vItem.duration, vItem.rating, vItem.views, _
+            ' An empty view count is passed as 0, which is not shown.
+            internalListAdd(tmpItemStatus, tmpName, vItem.duration, vItem.rating, If(Trim(vItem.views) = "", 0, vItem.views), _
              New Size(vList.thumbnailX, vList.thumbnailY), vItem.thumbnail, vItem.UniqueID(), vItem)
 
             ' Sort buttons are only built on a fresh list. Each field gets at most one button,
@@ -222,6 +223,8 @@ Module mdlListFunctions
     ''' </summary>
     Public Sub listUpdateButtons()
         If Client.currentList.Items.SelectedItems.Count > 0 Then
+            ' Off first, so a selection without a downloaded row leaves it off.
+            Client.btnWatch.Enabled = False
             For Each lItem As GLItem In Client.currentList.Items.SelectedItems
                 Dim tmpItem As PluginBase.PluginBase.videoItem = _
                  CType(lItem.Tag, PluginBase.PluginBase.videoItem)
@@ -573,7 +576,10 @@ Module mdlListFunctions
     ''' </summary>
     Private Sub internalListChangeThumb(ByVal itemID As String, ByVal uniqueID As String, ByVal thumbFilename As String)
         Try
-            Client.thumbList.Images.Add(uniqueID, Image.FromFile(thumbFilename))
+            ' The list keeps a copy, so the file is released at once.
+            Using thumb As Image = Image.FromFile(thumbFilename)
+                Client.thumbList.Images.Add(uniqueID, New Bitmap(thumb))
+            End Using
 
             Dim lItem As GLItem = Client.currentList.Items(CInt(itemID))
             Dim thumbItem As GLSubItem = lItem.SubItems(1)

@@ -159,9 +159,15 @@ Public Module mdlQueues
         Try
             For Each o As Object In curEncodes
                 Dim k As curEncodeType = o
-                k.encodeItem.CloseProcess()
+                ' One failing close does not keep the others running.
+                Try
+                    k.encodeItem.CloseProcess()
+                Catch ex As Exception
+                    mdlLog.Log("Error : " & ex.ToString)
+                End Try
             Next
         Catch ex As Exception
+            mdlLog.Log("Error : " & ex.ToString)
         End Try
     End Sub
     ''' <summary>

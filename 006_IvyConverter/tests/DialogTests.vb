@@ -17,6 +17,16 @@ Public Class DialogTests
                 Settings.DownloadLimit = 2
                 Settings.applyChanges()
             End Sub)
+        ' a changed automate hour asks on closing, and No reverts it
+        Dim hour As Integer = Settings.AutomateTime
+        AnswerDialog("No")
+        Run(Sub()
+                Dim dialog As New Options
+                dialog.Show()
+                dialog.automateTime.Value = dialog.automateTime.Value Mod 12 + 1
+                dialog.Close()
+            End Sub)
+        Assert.Equal(hour, Settings.AutomateTime)
         ' the version list: a missing DLL is listed as 0.0
         Assert.Equal(New Version(0, 0), Updates.GetDLLVersion("NoSuch.dll"))
         Assert.Equal(New Version(1, 1, 0, 0), Updates.GetDLLVersion("PluginBase.dll"))
@@ -86,10 +96,22 @@ Public Class DialogTests
         Assert.False(Updates.CheckNewPlugin(offered))
         File.Delete(installed)
         Dim manager As Plugins = Read(Function() Global.IvyConverter.My.MyProject.Forms.Plugins)
+        Dim list As String = Path.Combine(AppDir, "www", "updates.example", "site", "uploads", "Ivy", "getUpdates.php")
+        Dim shipped As String = File.ReadAllText(list)
+        File.AppendAllText(list, "missing;Missing site plugin;1.0.0.0;http://updates.example/plugins/SitemissingPlugin.dll;plugins\SitemissingPlugin.dll;True" & vbCrLf)
         Try
             Assert.True(Updates.CheckNewPlugin(offered))
             Run(Sub() manager.Show())
-            Assert.True(WaitUntil(Function() manager.lstNew.Items.Count = 1 And manager.grpInstall.Enabled))
+            Assert.True(WaitUntil(Function() manager.lstNew.Items.Count = 2 And manager.grpInstall.Enabled))
+            ' a plugin whose download fails is neither queued nor shown as installed
+            AnswerDialog("OK")
+            Run(Sub()
+                    manager.lstNew.SelectedItem = "Missing site plugin"
+                    manager.btnInstall.PerformClick()
+                End Sub)
+            Assert.False(File.Exists(Path.Combine(AppDir, "updater.inf")))
+            Assert.False(File.Exists(Path.Combine(AppDir, "plugins", "SitemissingPlugin.dll")))
+            Assert.Contains("Missing site plugin", Read(Function() manager.lstNew.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList()))
             Run(Sub()
                     manager.lstNew.SelectedIndex = 0
                     manager.btnInstall.PerformClick()
@@ -109,6 +131,8 @@ Public Class DialogTests
             Assert.Contains("RemovePlugin example", removal)
             Assert.Contains("Run ", removal)
         Finally
+            File.WriteAllText(list, shipped)
+            File.Delete(Path.Combine(AppDir, "plugins", "SitemissingPlugin.dll"))
             File.Delete(Path.Combine(AppDir, "updater.inf"))
             If Not File.Exists(installed) Then File.Copy(Path.Combine(AppDir, "www", "updates.example", "plugins", "SiteexamplePlugin.dll"), installed)
         End Try

@@ -22,6 +22,14 @@ Public Class DownloadTests
             End Sub)
         ShowTab(form, "newest", 5)
         Assert.Equal("Previously Downloaded", Read(Function() Row(form.currentList, "Sunset over the bay").SubItems(3).Text))
+        ' Watch is on while a downloaded row is selected, and off again once a Ctrl-click takes that row out
+        Run(Sub()
+                SelectRows(form.currentList, 0, 3)
+                Assert.True(form.btnWatch.Enabled)
+                form.currentList.Items(0).GetType().GetField("Selected", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(form.currentList.Items(0), False)
+                GetType(GlacialComponents.Controls.GlacialList).GetMethod("SelectionChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.currentList, Nothing)
+                Assert.False(form.btnWatch.Enabled)
+            End Sub)
     End Sub
 
     <Fact>

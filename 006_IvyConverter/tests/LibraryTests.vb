@@ -14,7 +14,7 @@ Public Class LibraryTests
     End Function
 
     Private Function Tile(ByVal file As String) As LibraryItemBox
-        Return form.LibraryCont.libraryView.itemPanel.Controls.Cast(Of LibraryItemBox).FirstOrDefault(Function(t) CStr(t.Tag) = file)
+        Return form.LibraryCont.libraryView.itemPanel.Controls.OfType(Of LibraryItemBox).FirstOrDefault(Function(t) CStr(t.Tag) = file)
     End Function
 
     <Fact>
@@ -31,7 +31,7 @@ Public Class LibraryTests
         Run(Sub()
                 ClickAt(form.slSummaryList, 20, 165)
                 Assert.True(form.LibraryCont.Visible)
-                Assert.Equal(mdlLibrary.getLibraryCount(), form.LibraryCont.libraryView.itemPanel.Controls.Count)
+                Assert.Equal(mdlLibrary.getLibraryCount(), form.LibraryCont.libraryView.itemPanel.Controls.OfType(Of LibraryItemBox).Count)
                 Dim beachTile As LibraryItemBox = Tile(beach)
                 beachTile.RenameEntryToolStripMenuItem.PerformClick()
                 beachTile.nameTextBox.Text = "Beach at noon"
@@ -63,13 +63,22 @@ Public Class LibraryTests
         Next
         Run(Sub()
                 ClickAt(form.slSummaryList, 20, 165)
+                ' text dragged over the library is refused
+                Dim text As New DragEventArgs(New DataObject(DataFormats.Text, "just text"), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+                GetType(Control).GetMethod("OnDragEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.LibraryCont.libraryView, New Object() {text})
+                Assert.Equal(DragDropEffects.None, text.Effect)
                 Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, dropped.ToArray()), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link)
                 GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.LibraryCont.libraryView, New Object() {drop})
                 Dim count As Integer = mdlLibrary.getLibraryCount()
                 Assert.Equal(2, form.LibraryCont.page.maxPage)
-                Dim firstPage As List(Of String) = form.LibraryCont.libraryView.itemPanel.Controls.Cast(Of Control).Select(Function(t) CStr(t.Tag)).ToList()
+                Dim firstTiles As List(Of LibraryItemBox) = form.LibraryCont.libraryView.itemPanel.Controls.OfType(Of LibraryItemBox).ToList()
+                Dim firstPage As List(Of String) = firstTiles.Select(Function(t) CStr(t.Tag)).ToList()
                 form.LibraryCont.page.goForwards()
-                Dim secondPage As List(Of String) = form.LibraryCont.libraryView.itemPanel.Controls.Cast(Of Control).Select(Function(t) CStr(t.Tag)).ToList()
+                Dim secondPage As List(Of String) = form.LibraryCont.libraryView.itemPanel.Controls.OfType(Of LibraryItemBox).Select(Function(t) CStr(t.Tag)).ToList()
+                ' the page change disposed every tile of the first page and kept the "No Videos" label
+                Assert.True(firstTiles.All(Function(t) t.IsDisposed))
+                Assert.False(form.LibraryCont.libraryView.noVideos.IsDisposed)
+                Assert.Contains(form.LibraryCont.libraryView.noVideos, form.LibraryCont.libraryView.itemPanel.Controls.Cast(Of Control))
                 Assert.Equal(99, firstPage.Count)
                 Assert.Empty(firstPage.Intersect(secondPage))
                 Assert.Equal(count, firstPage.Count + secondPage.Count)
@@ -94,6 +103,22 @@ Public Class LibraryTests
         Dim watch As New PluginBase.PluginBase.videoItem With {.id = "http://videos.example/watch/rain.html", .parentSite = "example"}
         Assert.True(New clsMessageClient().SendMessage("--minimized http://videos.example/watch/rain.html"))
         Assert.True(WaitUntil(Function() mdlDownloadManager.IsDownloaded(watch)))
+        ' a second server finding every port of its range taken stores no port of its own
+        Dim taken As New List(Of Sockets.TcpListener)
+        For port As Integer = 55555 To 55570
+            Try
+                taken.Add(New Sockets.TcpListener(IPAddress.Loopback, port))
+                taken.Last.Start()
+            Catch
+            End Try
+        Next
+        Dim stored As Long = New clsMessageClient().GetPort()
+        Try
+            Call New clsMessageServer().StartServer()
+            Assert.Equal(stored, New clsMessageClient().GetPort())
+        Finally
+            taken.ForEach(Sub(l) l.Stop())
+        End Try
     End Sub
 
     <Fact>

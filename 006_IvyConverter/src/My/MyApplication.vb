@@ -34,7 +34,7 @@ Namespace My
             Next
             If e.CommandLine.Count >= 1 Then
                 ' Keeps resending while SendMessage returns False, for up to 10 failed tries.
-                Do While attempts < 10 And Not messageClient.SendMessage(commandLine)
+                Do While attempts < 10 AndAlso Not messageClient.SendMessage(commandLine)
                     attempts += 1
                 Loop
                 If attempts >= 10 Then
