@@ -78,7 +78,7 @@ Public Class SiteOtherPlugin : Implements BasePlugin
         If matches.Count = 0 Then
             matches = Regex.Matches(page, "'([^']*(\.mov|\.mpg|\.mpeg|\.avi|\.flv|\.wmv|\.mp4))'")
             If matches.Count = 0 Then
-                matches = Regex.Matches(page, "([^\s=]*(\.mov|\.mpg|\.mpeg|\.avi|\.flv|\.wmv))\s")
+                matches = Regex.Matches(page, "([^\s=]*(\.mov|\.mpg|\.mpeg|\.avi|\.flv|\.wmv|\.mp4))\s")
             End If
         End If
         Dim m As Match
