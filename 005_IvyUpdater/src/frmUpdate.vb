@@ -88,12 +88,14 @@ Public Class frmUpdate
 
             Dim ProcsX As Process() = Process.GetProcessesByName(sFileName)
             For Each P As Process In ProcsX
-
-                P.Kill()
-                While Not P.HasExited
-                    Application.DoEvents()
+                ' One process that has already exited, or cannot be killed, does not stop the others.
+                Try
                     P.Kill()
-                End While
+                    While Not P.WaitForExit(100)
+                        Application.DoEvents()
+                    End While
+                Catch ex As Exception
+                End Try
             Next
 
         Catch ex As Exception
