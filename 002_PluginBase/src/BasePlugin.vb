@@ -329,8 +329,9 @@ Public Module PluginBase
         ' For example, subject "id=42&x", begin "id=" and endto "&" give begpos 3, endpos 5 and
         ' the result "42".
         ' A missing begin gives "".
-        If subject.IndexOf(begin) = -1 Then Return ""
-        Dim begpos As Integer = subject.IndexOf(begin) + begin.Length
+        Dim begpos As Integer = subject.IndexOf(begin)
+        If begpos = -1 Then Return ""
+        begpos += begin.Length
         Dim endpos As Integer
         If endto = "" Then
             endpos = subject.Length
@@ -355,8 +356,9 @@ Public Module PluginBase
         Try
             ' A startAt outside the subject throws, and the Catch turns that into "". A missing begin
             ' gives "".
-            If subject.IndexOf(begin, startAt) = -1 Then Return ""
-            Dim begpos As Integer = subject.IndexOf(begin, startAt) + begin.Length
+            Dim begpos As Integer = subject.IndexOf(begin, startAt)
+            If begpos = -1 Then Return ""
+            begpos += begin.Length
             Dim endpos As Integer
             If endto = "" Then
                 endpos = subject.Length

@@ -21,7 +21,6 @@ Public Class clsMessageClient
             Else
                 SendMessage = False
             End If
-            client.Close()
         Catch ex As Exception
             SendMessage = False
         Finally
