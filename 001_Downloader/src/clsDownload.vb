@@ -71,7 +71,7 @@ Public Class clsDownload
     Private Function CalculateSpeed(ByVal addBytes As Long) As Long
         Static lastCheck As DateTime = Now
         Static lastSpeed As Long = 0
-        Static bytesSinceCheck As Object = 0
+        Static bytesSinceCheck As Long = 0
         Static averager As New clsAverager
 
         ' The floor of 1 ms avoids dividing by zero. Speed is bytes per millisecond, worked out
@@ -152,8 +152,7 @@ Public Class clsDownload
             downloading = False
             ' When paused, the stream stays open and no status is sent, so resume keeps appending
             ' to the same stream.
-            If paused Then
-            Else
+            If Not paused Then
                 If dlFile IsNot Nothing Then dlFile.Close()
                 If userCancel Then
                     p_CallOnChange(p_CallData, UpdateProgressStatusType.DownloadCancelled, 0, Nothing)
@@ -178,11 +177,7 @@ Public Class clsDownload
         Dim res As System.Net.HttpWebResponse
         Dim supportsRange As Boolean
 
-        Try
-            res = req.GetResponse
-        Catch ex As Exception
-            Throw ex
-        End Try
+        res = req.GetResponse
         If res.Headers(HttpResponseHeader.AcceptRanges) IsNot Nothing AndAlso res.Headers(HttpResponseHeader.AcceptRanges) = "bytes" Then
             supportsRange = True
         End If
@@ -191,11 +186,9 @@ Public Class clsDownload
             supportsRange = True
         End If
 
-        If res.StatusCode <> 0 Then
-            ' A 206 reply means the range was honoured.
-            If res.StatusCode = 206 Then
-                supportsRange = True
-            End If
+        ' A 206 reply means the range was honoured.
+        If res.StatusCode = HttpStatusCode.PartialContent Then
+            supportsRange = True
         End If
 
         If supportsRange = False Then
