@@ -145,8 +145,7 @@ Public Module PluginBase
 
 #Region "CheckEmbed"
     Public Function checkSourceEmbed(ByVal page As String) As DownloadInfo
-        Dim j As DownloadInfo = New DownloadInfo("")
-        Return j
+        Return New DownloadInfo("")
     End Function
 #End Region
 
@@ -238,11 +237,9 @@ Public Module PluginBase
                 loadedPlugins(site) = currentAssembly
             End If
         End SyncLock
-        Dim currentPlugin As BasePlugin
         ' The last argument makes the class lookup ignore case, so the lowercased site name still
         ' matches. An unknown class gives Nothing, and callers then fail when they use the plugin.
-        currentPlugin = currentAssembly.CreateInstance(classPath, True)
-        Return currentPlugin
+        Return currentAssembly.CreateInstance(classPath, True)
     End Function
 #End Region
 
@@ -252,8 +249,7 @@ Public Module PluginBase
     End Function
 
     Public Function stripComments(ByVal page As String) As String
-        Dim page2 As String = Regex.Replace(page, "<!-- [\w\W\s\S]*? -->", "")
-        Return page2
+        Return Regex.Replace(page, "<!-- [\w\W\s\S]*? -->", "")
     End Function
 
     Public Function getResponseLocation(ByVal url As String) As String
@@ -281,7 +277,6 @@ Public Module PluginBase
         Dim Webclient As WebClient = New WebClient()
         Dim Data As Byte()
         Dim ResponseData As String
-        Dim ResponseHTML As String = ""
         Webclient.Headers.Add(HttpRequestHeader.ContentType, "application/x-www-form-urlencoded")
         ' post must already be form-encoded. Both the body and the reply go through ASCII, so
         ' other characters become '?'.
@@ -300,7 +295,6 @@ Public Module PluginBase
     Public Function getUniques(ByVal mc As MatchCollection)
         Dim i As Integer = 0
         Dim t As Integer = 0
-        Dim output As Object = 0
         Dim check As Boolean
         Dim uniqueCollection As New Collection
         check = True
@@ -346,8 +340,7 @@ Public Module PluginBase
             mdlLog.Log("BaseFunctions : getBetween Error, check your begin and end arguments!")
             Return ""
         End If
-        Dim output As String = subject.Substring(begpos, dist)
-        Return output
+        Return subject.Substring(begpos, dist)
     End Function
 
     Public Function getBetween(ByVal subject As String, ByVal begin As String, ByVal endto As String, ByVal startAt As Integer)
@@ -370,8 +363,7 @@ Public Module PluginBase
                 mdlLog.Log("BaseFunctions : getBetween Error, check your begin and end arguments!")
                 Return ""
             End If
-            Dim output As String = subject.Substring(begpos, dist)
-            Return output
+            Return subject.Substring(begpos, dist)
         Catch
             Return ""
         End Try
