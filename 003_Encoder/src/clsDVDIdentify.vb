@@ -55,7 +55,7 @@ Public Class clsDVDIdentify
     ''' reports as no DVD.
     ''' </summary>
     Public Shared Function generateDVDInfo(ByVal drive As String, Optional ByVal title As String = "") As DVDInfo
-        Dim identify As String = GetAppPath() & "\mplayer\mplayer.exe"
+        Dim mplayerPath As String = GetAppPath() & "\mplayer\mplayer.exe"
         Dim args As String
 
         Dim info As New DVDInfo()
@@ -76,7 +76,7 @@ Public Class clsDVDIdentify
             identifyProc.StartInfo.WorkingDirectory = GetAppPath()
             identifyProc.StartInfo.Arguments = args
             identifyProc.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
-            identifyProc.StartInfo.FileName = identify
+            identifyProc.StartInfo.FileName = mplayerPath
             identifyProc.StartInfo.UseShellExecute = False
             identifyProc.StartInfo.RedirectStandardOutput = True
             ' Standard error is not read, so it is not redirected: a full pipe would stop the player.

@@ -133,16 +133,16 @@ Public Class clsEncoder
     ''' CurProc_Exited.
     ''' </summary>
     Public Sub EncodeGeneral(ByVal FromFile As String, ByVal ToFile As String, ByVal Title As String, ByVal Format As String)
-        Dim info As String = ""
+        Dim program As String = ""
         Dim args As String = ""
         If curEncoder = UsingEncoder.ffmpeg Then
-            info = GetAppPath() & "\ffmpeg\ffmpeg.exe"
+            program = GetAppPath() & "\ffmpeg\ffmpeg.exe"
             args = GetffMpegArgs(currentProfile, FromFile, Title, ToFile, Format, False)
         ElseIf curEncoder = UsingEncoder.stepEncodeffMpeg Then
-            info = GetAppPath() & "\ffmpeg\ffmpeg.exe"
+            program = GetAppPath() & "\ffmpeg\ffmpeg.exe"
             args = GetffMpegArgs(currentProfile, FromFile, Title, ToFile, Format, True)
         ElseIf curEncoder = UsingEncoder.stepEncodeMencoder Then
-            info = GetAppPath() & "\mplayer\mencoder.exe"
+            program = GetAppPath() & "\mplayer\mencoder.exe"
             args = GetMencoderArgs(currentProfile, FromFile, Title, ToFile)
         End If
 
@@ -156,7 +156,7 @@ Public Class clsEncoder
         CurProc.StartInfo.WorkingDirectory = GetAppPath()
         CurProc.StartInfo.Arguments = args
         CurProc.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
-        CurProc.StartInfo.FileName = info
+        CurProc.StartInfo.FileName = program
 
 
         CurProc.StartInfo.UseShellExecute = False
@@ -177,21 +177,21 @@ Public Class clsEncoder
         CurProc.BeginErrorReadLine()
     End Sub
 
-    Dim Match_MEnc As Regex
-    Dim Match_MEnc2 As Regex
-    Dim Match_FfMpeg As Regex
+    Dim Match_MEncPercent As Regex
+    Dim Match_MEncFrames As Regex
+    Dim Match_FfMpegDuration As Regex
     ''' <summary>
     ''' Total duration in seconds taken from ffmpeg's Duration line. For example, 01:02:03 gives
     ''' 3723.
     ''' </summary>
     Dim VideoInfo_Time As Integer
-    Dim Match_FfMpeg2 As Regex
+    Dim Match_FfMpegTime As Regex
 
     Private Sub CheckLastLine(ByVal LastLine As String)
-        If Match_MEnc Is Nothing Then Match_MEnc = New Regex("[0-9]+\%", RegexOptions.Compiled)
-        If Match_MEnc2 Is Nothing Then Match_MEnc2 = New Regex("[0-9]+f", RegexOptions.Compiled)
-        If Match_FfMpeg Is Nothing Then Match_FfMpeg = New Regex("[0-9]+\:[0-9]+:[0-9]+", RegexOptions.Compiled)
-        If Match_FfMpeg2 Is Nothing Then Match_FfMpeg2 = New Regex("time\=[0-9]+", RegexOptions.Compiled)
+        If Match_MEncPercent Is Nothing Then Match_MEncPercent = New Regex("[0-9]+\%", RegexOptions.Compiled)
+        If Match_MEncFrames Is Nothing Then Match_MEncFrames = New Regex("[0-9]+f", RegexOptions.Compiled)
+        If Match_FfMpegDuration Is Nothing Then Match_FfMpegDuration = New Regex("[0-9]+\:[0-9]+:[0-9]+", RegexOptions.Compiled)
+        If Match_FfMpegTime Is Nothing Then Match_FfMpegTime = New Regex("time\=[0-9]+", RegexOptions.Compiled)
 
         ' NullReference (Obj reference) check
         If LastLine Is Nothing Then
@@ -206,28 +206,28 @@ Public Class clsEncoder
             ' Mencoder status lines start with "Pos:". The percent ("42%") is read first, then the
             ' frame count ("1500f").
             If LastLine.StartsWith("Pos:") Then
-                Dim M As Match = Match_MEnc.Match(LastLine)
-                If (M.Value) <> "" Then
+                Dim M As Match = Match_MEncPercent.Match(LastLine)
+                If M.Value <> "" Then
                     newValue = Val(M.Value)
                 End If
 
-                M = Match_MEnc2.Match(LastLine)
+                M = Match_MEncFrames.Match(LastLine)
                 ' With a frame limit, frames override the percent. For example, 1500 of 3000 gives
                 ' 50.
                 If (M.Value <> "") And (frameLimit > 0) Then
-                    newValue = (Val(M.Value)) / (frameLimit) * 100
+                    newValue = Val(M.Value) / frameLimit * 100
                 End If
             End If
 
         Else
-            Dim M As Match = Match_FfMpeg.Match(LastLine)
+            Dim M As Match = Match_FfMpegDuration.Match(LastLine)
             Dim FFTime As DateTime
             If (M.Value <> "") And InStr(LastLine, "Duration", CompareMethod.Text) > 0 Then
                 ' Parse attaches today's date, and only hour, minute and second are used.
                 FFTime = DateTime.Parse(M.Value)
-                VideoInfo_Time = (FFTime).Hour * 3600 + FFTime.Minute * 60 + FFTime.Second
+                VideoInfo_Time = FFTime.Hour * 3600 + FFTime.Minute * 60 + FFTime.Second
             End If
-            M = Match_FfMpeg2.Match(LastLine)
+            M = Match_FfMpegTime.Match(LastLine)
             If M.Value <> "" Then
                 Dim curTime As Integer
                 Try

@@ -82,8 +82,7 @@ Public Class clsIdentify
     End Sub
     Private Sub CurProc_ErrorDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles CurProc.ErrorDataReceived
         ' e.Data is Nothing when the stream closes. That only appends a blank line.
-        Dim LastLine As String = CStr(e.Data)
-        CheckLastLine(LastLine)
+        CheckLastLine(e.Data)
     End Sub
 
     Private Sub CurProc_Exited(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurProc.Exited
@@ -93,8 +92,7 @@ Public Class clsIdentify
         RaiseEvent IdentifyFile(retFormat)
     End Sub
     Private Sub CurProc_OutputDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles CurProc.OutputDataReceived
-        Dim LastLine As String = CStr(e.Data)
-        CheckLastLine(LastLine)
+        CheckLastLine(e.Data)
     End Sub
 
 

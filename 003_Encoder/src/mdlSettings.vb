@@ -92,8 +92,7 @@ Public Module mdlSettings
         ' Relative "profiles.xml" until LoadProfiles has run, which resolves against the current
         ' directory. Afterwards it is the application folder path. An existing file is
         ' overwritten.
-        Dim finalFile As String = profilePath
-        writer = New IO.StreamWriter(finalFile)
+        writer = New IO.StreamWriter(profilePath)
         s.Serialize(writer, listOfProfiles)
         writer.Close()
     End Sub
@@ -111,8 +110,7 @@ Public Module mdlSettings
             Dim s As New Xml.Serialization.XmlSerializer(listOfProfiles.GetType, Extr)
             listOfProfiles.Clear()
 
-            Dim readfile As String = profilePath
-            Using reader As IO.TextReader = New IO.StreamReader(readfile)
+            Using reader As IO.TextReader = New IO.StreamReader(profilePath)
                 listOfProfiles = CType(s.Deserialize(reader), ArrayList)
             End Using
         Catch ex As Exception
@@ -126,9 +124,7 @@ Public Module mdlSettings
     End Sub
 
     Public Function getMplayerArgs(ByVal inputfile As String) As String
-        Dim tempmp As String = p_generalMplayerArgs
-        tempmp = tempmp.Replace("[INPUT_FILE]", inputfile)
-        Return tempmp
+        Return p_generalMplayerArgs.Replace("[INPUT_FILE]", inputfile)
     End Function
 
     Public Function GetffMpegArgs(ByVal CurP As EncoderProfile, ByVal inputFile As String, ByVal title As String, ByVal outFile As String, ByVal format As String, Optional ByVal StepEncode As Boolean = False) As String
