@@ -15,7 +15,7 @@ Public Class Settings
             Return getSetting("ProjectName")
         End Get
         Set(ByVal value As String)
-            setSetting("ProjectName", CStr(value))
+            setSetting("ProjectName", value)
         End Set
     End Property
 
@@ -24,7 +24,7 @@ Public Class Settings
             Return getSetting("VideosFolder")
         End Get
         Set(ByVal value As String)
-            setSetting("VideosFolder", CStr(value))
+            setSetting("VideosFolder", value)
         End Set
     End Property
     Public Shared Property EncoderLimit() As Decimal
@@ -41,7 +41,7 @@ Public Class Settings
             Return getSetting("EncoderProfile")
         End Get
         Set(ByVal value As String)
-            setSetting("EncoderProfile", CStr(value))
+            setSetting("EncoderProfile", value)
         End Set
     End Property
     Public Shared Property EncoderDVDProfile() As String
@@ -55,7 +55,7 @@ Public Class Settings
             Return tmpVal
         End Get
         Set(ByVal value As String)
-            setSetting("EncoderDVDProfile", CStr(value))
+            setSetting("EncoderDVDProfile", value)
         End Set
     End Property
     Public Shared Property DownloadLimit() As Decimal
@@ -218,14 +218,12 @@ Public Class Settings
             Return colRules
         End Get
         Set(ByVal value As Collection)
-            Dim newRule As New automateRule
             Dim toWrite As String = ""
             For Each curRule As automateRule In value
-                newRule = curRule
                 ' Rules with an empty action, a howMany of zero or less, or an empty howManyString
                 ' are dropped when saving.
-                If newRule.action <> "" And newRule.howMany > 0 And newRule.howManyString <> "" Then
-                    toWrite &= newRule.action & "&" & newRule.howMany & "&" & newRule.howManyString & "&" & newRule.plugin & "&" & newRule.search & ";"
+                If curRule.action <> "" And curRule.howMany > 0 And curRule.howManyString <> "" Then
+                    toWrite &= curRule.action & "&" & curRule.howMany & "&" & curRule.howManyString & "&" & curRule.plugin & "&" & curRule.search & ";"
                 End If
             Next
             setSetting("automateRules", toWrite)
