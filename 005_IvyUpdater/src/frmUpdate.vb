@@ -63,7 +63,7 @@ Public Class frmUpdate
             ' The prefix check is case-insensitive, so only its three-character length is removed
             ' here.
             Dim componentPath As String = component.Substring("run".Length)
-            componentpath = IO.Path.Combine(Application.StartupPath, componentpath)
+            componentPath = IO.Path.Combine(Application.StartupPath, componentPath)
 
             Dim p As Process = Process.Start(componentPath)
             ' Polls instead of blocking, so the form stays responsive while setup runs.
@@ -81,8 +81,6 @@ Public Class frmUpdate
         Try
 
             Dim cPath As String = Component.Substring(5)
-
-            Dim cntr As Integer = 0
 
             Dim sFileName As String = Path.GetFileName(cPath).Replace(".exe", "")
 
@@ -119,10 +117,9 @@ Public Class frmUpdate
                 If x.StartsWith("Kill ") Then
                     KillComponent(x)
                 ElseIf x.StartsWith("Run ") Then
-                    Dim filepath As String = x.Substring(4)
                     ' The last "Run " line wins, and its path is used as written rather than
                     ' joined to the startup folder.
-                    program = filepath
+                    program = x.Substring(4)
                 ElseIf x.StartsWith("RemovePlugin ") Then
                     Try
                         '21.1.2022
