@@ -83,14 +83,12 @@ Public Class SiteOtherPlugin : Implements BasePlugin
         End If
         Dim m As Match
         Dim source As String
-        Dim dl As DownloadInfo
         ' Only the first match is used; the loop always returns on its first pass.
         For Each m In matches
             ' Group 1 is the link without its surrounding quotes or trailing whitespace.
-            source = m.Groups(1).Value.ToString
+            source = m.Groups(1).Value
             Log("Other found file: " & source)
-            dl = New DownloadInfo(isPossiblyURLEncoded(source), "")
-            Return dl
+            Return New DownloadInfo(isPossiblyURLEncoded(source), "")
         Next
         ' Nothing is returned when every step fails.
         Return Nothing
