@@ -30,7 +30,7 @@ Partial Class DVDEncode
         Me.PictureBox2 = New System.Windows.Forms.PictureBox
         Me.Label5 = New System.Windows.Forms.Label
         Me.encoderProf = New System.Windows.Forms.ComboBox
-        Me.nodvdonoz = New System.Windows.Forms.Label
+        Me.noDVDLbl = New System.Windows.Forms.Label
         Me.pnlPreview = New System.Windows.Forms.Panel
         Me.volumeDown = New IvyConverter.SimpleButton
         Me.volumeUp = New IvyConverter.SimpleButton
@@ -153,15 +153,15 @@ Partial Class DVDEncode
         Me.encoderProf.Size = New System.Drawing.Size(240, 21)
         Me.encoderProf.TabIndex = 13
         '
-        'nodvdonoz
+        'noDVDLbl
         '
-        Me.nodvdonoz.ForeColor = System.Drawing.Color.Red
-        Me.nodvdonoz.Location = New System.Drawing.Point(11, 187)
-        Me.nodvdonoz.Name = "nodvdonoz"
-        Me.nodvdonoz.Size = New System.Drawing.Size(132, 32)
-        Me.nodvdonoz.TabIndex = 14
-        Me.nodvdonoz.Text = "No DVD Found in the specified Drive"
-        Me.nodvdonoz.Visible = False
+        Me.noDVDLbl.ForeColor = System.Drawing.Color.Red
+        Me.noDVDLbl.Location = New System.Drawing.Point(11, 187)
+        Me.noDVDLbl.Name = "noDVDLbl"
+        Me.noDVDLbl.Size = New System.Drawing.Size(132, 32)
+        Me.noDVDLbl.TabIndex = 14
+        Me.noDVDLbl.Text = "No DVD Found in the specified Drive"
+        Me.noDVDLbl.Visible = False
         '
         'pnlPreview
         '
@@ -377,7 +377,7 @@ Partial Class DVDEncode
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.titleSelect)
         Me.Controls.Add(Me.goEncode)
-        Me.Controls.Add(Me.nodvdonoz)
+        Me.Controls.Add(Me.noDVDLbl)
         Me.MinimumSize = New System.Drawing.Size(407, 533)
         Me.Name = "DVDEncode"
         Me.Text = "Encode DVD"
@@ -400,7 +400,7 @@ Partial Class DVDEncode
     Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents encoderProf As System.Windows.Forms.ComboBox
-    Friend WithEvents nodvdonoz As System.Windows.Forms.Label
+    Friend WithEvents noDVDLbl As System.Windows.Forms.Label
     Friend WithEvents pnlPreview As System.Windows.Forms.Panel
     Friend WithEvents btnSkipLeft As IvyConverter.SimpleButton
     Friend WithEvents btnSkipRight As IvyConverter.SimpleButton

@@ -9,8 +9,6 @@ Public Class DVDEncode
     Private curInfo As Encoder.clsDVDIdentify.DVDInfo
     Private WithEvents CurProc As Process
     Private dvdThread As Threading.Thread
-    Private t_currentDrive As String
-    Private t_threadOut As Encoder.clsDVDIdentify.DVDInfo
     Public Delegate Sub getDriveInfoFinishedDelegate()
     Public Delegate Sub DVDCompleteDelegate(ByVal info As Encoder.clsDVDIdentify.DVDInfo)
 
@@ -228,9 +226,9 @@ Public Class DVDEncode
 
     Private Sub enableNoDVD(ByVal enable As Boolean)
         If enable Then
-            nodvdonoz.Visible = True
+            noDVDLbl.Visible = True
         Else
-            nodvdonoz.Visible = False
+            noDVDLbl.Visible = False
         End If
     End Sub
 
@@ -285,12 +283,9 @@ Public Class DVDEncode
     End Sub
 
     Private Function GetChosenProfile() As String
-        Dim ep As Encoder.mdlSettings.EncoderProfile
         For Each p As Encoder.mdlSettings.EncoderProfile In Encoder.mdlSettings.GetProfileList
-            ep = p
-
-            If ep.DisplayName = encoderProf.SelectedItem Then
-                Return ep.internalName
+            If p.DisplayName = encoderProf.SelectedItem Then
+                Return p.internalName
             End If
         Next
 

@@ -97,8 +97,6 @@ Public Class LibraryItemBox
 
     Public Sub myPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         If thumbLoaded Then
-            Dim p1, p2 As Point
-            p1 = New Point(thumb.Location.X, thumb.Location.Y + Me.Height + 1)
             ' The reflection starts one pixel below the thumbnail. With the thumbnail at (6,3) and
             ' 75 high, that is y=79, so a 105-high control shows only rows 79 to 104.
             e.Graphics.DrawImage(ref, thumb.Location.X, thumb.Location.Y + thumb.Height + 1, thumb.Width, thumb.Height)

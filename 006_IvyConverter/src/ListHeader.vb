@@ -245,8 +245,8 @@ Public Class ListHeader
         Dim i As Integer
         Dim x As Integer
         Dim n As Integer
-        Dim cImg1 As Image
-        Dim cImg2 As Image
+        Dim cLeft As Image
+        Dim cRight As Image
         Dim cBack As Image
         Dim strFmt As New StringFormat()
         strFmt.Alignment = StringAlignment.Center
@@ -274,21 +274,21 @@ Public Class ListHeader
             If hoverButton = n Then
                 ' Button is hovered
                 ' Set images to the hover images
-                cImg1 = headerHoverLeft
-                cImg2 = headerHoverRight
+                cLeft = headerHoverLeft
+                cRight = headerHoverRight
                 cBack = headerHoverBack
                 strBrush = New SolidBrush(Color.White)
             ElseIf selectedButton = n Then
                 ' Button is pressed
                 ' Set images to the down images
-                cImg1 = headerDownLeft
-                cImg2 = headerDownRight
+                cLeft = headerDownLeft
+                cRight = headerDownRight
                 cBack = headerDownBack
                 strBrush = New SolidBrush(Color.White)
             Else
                 ' Set images to be empty
-                cImg1 = Nothing
-                cImg2 = Nothing
+                cLeft = Nothing
+                cRight = Nothing
                 cBack = Nothing
                 If cButton.allowSelect = False Then
                     strBrush = New SolidBrush(Color.Black)
@@ -304,13 +304,13 @@ Public Class ListHeader
             ' All edge widths come from the down images, while AddButton sizes buttons from the
             ' hover images. Both sets need the same edge width.
             i = headerDownLeft.Width
-            If Not cImg1 Is Nothing Then e.Graphics.DrawImage(cImg1, x, cButton.drawRect.Y, i, cImg1.Height)
+            If Not cLeft Is Nothing Then e.Graphics.DrawImage(cLeft, x, cButton.drawRect.Y, i, cLeft.Height)
 
             ' Draw background
             x += i
             i = cButton.drawRect.Width - (2 * i)
-            ' cBack is only set together with cImg1, so cImg1 is not Nothing here.
-            If Not cBack Is Nothing Then e.Graphics.DrawImage(cBack, x, cButton.drawRect.Y, i, cImg1.Height)
+            ' cBack is only set together with cLeft, so cLeft is not Nothing here.
+            If Not cBack Is Nothing Then e.Graphics.DrawImage(cBack, x, cButton.drawRect.Y, i, cLeft.Height)
 
             ' Draw text
             Dim strLoc As New Rectangle
@@ -324,7 +324,7 @@ Public Class ListHeader
             ' Draw right side of the button
             x += i
             i = headerDownRight.Width
-            If Not cImg2 Is Nothing Then e.Graphics.DrawImage(cImg2, x, cButton.drawRect.Y, i, headerDownLeft.Height)
+            If Not cRight Is Nothing Then e.Graphics.DrawImage(cRight, x, cButton.drawRect.Y, i, headerDownLeft.Height)
 
             ' Draw indicator if this is selected
             If selectedButton = n Then

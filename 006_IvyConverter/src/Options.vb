@@ -40,7 +40,7 @@ Public Class Options
 
     Private Sub Options_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Dim EnProfile As Encoder.mdlSettings.EncoderProfile
-        Dim lV As Thread
+        Dim versionThread As Thread
 
         ' Must come before any control is filled, or the ValueChanged and CheckedChanged handlers
         ' would write these same values back into Settings.
@@ -130,8 +130,8 @@ Public Class Options
         ' Version lookups run on a separate thread so Load is not held up by them; each result
         ' reaches the list through AddToList, emptied first for a second load of this form.
         Me.lstVersions.Items.Clear()
-        lV = New Thread(AddressOf Me.LoadVersions)
-        lV.Start()
+        versionThread = New Thread(AddressOf Me.LoadVersions)
+        versionThread.Start()
 
         Me.UpdateInformation()
         ' Set last, after every control holds its stored value.
@@ -358,7 +358,7 @@ Public Class Options
     ''' Maps the chosen display name back to its internalName. If two profiles share a display name,
     ''' the last match in the list wins.
     ''' </summary>
-    Private Sub cbbProfiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbProfiles.SelectedIndexChanged
+    Private Sub cbProfiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbProfiles.SelectedIndexChanged
         Dim EnProfile As Encoder.mdlSettings.EncoderProfile
         If (loaded) Then
             For Each EnProfile In Encoder.mdlSettings.GetProfileList()

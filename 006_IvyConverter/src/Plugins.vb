@@ -52,11 +52,9 @@ Public Class Plugins
 
     Private Sub EnableNewPlugins()
         lstNew.Items.Clear()
-        Dim tmpLI As Integer
-
         Dim tmpUpd As UpdateComponent
         For Each tmpUpd In newPlugins
-            tmpLI = lstNew.Items.Add(tmpUpd.fullName)
+            lstNew.Items.Add(tmpUpd.fullName)
         Next
         grpInstall.Enabled = True
     End Sub
@@ -69,7 +67,6 @@ Public Class Plugins
         ' Created first, so a failed fetch still leaves an empty list to show.
         newPlugins = New Collection
         Try
-            UpdFile = GetUpdateFile
             UpdFile = GetUpdateFile
             For Each tmpUpd In UpdFile.updateComponents
                 If CheckNewPlugin(tmpUpd) = True Then

@@ -29,7 +29,7 @@ Public Class Preview
         Return res
     End Function
 
-    Private Sub RunPLayer(ByVal File As String)
+    Private Sub RunPlayer(ByVal File As String)
         Try
             Dim mplayerArgs As String
             Dim mplayerPath As String = ""
@@ -66,7 +66,6 @@ Public Class Preview
     Dim p_File As String
     Sub ShowPreview(ByVal File As String)
         If ProjectSettings.Settings.WatchInDefault Then
-            Dim cFile As String = File
             Process.Start(File)
             ' With WatchInDefault set, the file opens in the system's default player and this form
             ' is disposed without being shown.
@@ -76,7 +75,7 @@ Public Class Preview
 
 
         p_File = File
-        RunPLayer(File)
+        RunPlayer(File)
         Me.Show()
     End Sub
 
@@ -126,29 +125,29 @@ Public Class Preview
     Sub checkOutput(ByVal output As String)
         Try
             If output Is Nothing Then Exit Sub
-            Dim pctMatches As MatchCollection
-            Dim pctMatch As Match
-            pctMatches = Regex.Matches(output, "ID_LENGTH=([0-9\.]+)")
-            If pctMatches.Count > 0 Then
-                pctMatch = pctMatches.Item(0)
-                FileLength = Val(pctMatch.Groups(1).Value)
+            Dim lineMatches As MatchCollection
+            Dim lineMatch As Match
+            lineMatches = Regex.Matches(output, "ID_LENGTH=([0-9\.]+)")
+            If lineMatches.Count > 0 Then
+                lineMatch = lineMatches.Item(0)
+                FileLength = Val(lineMatch.Groups(1).Value)
             End If
 
-            pctMatches = Regex.Matches(output, "V:[\s]+([0-9\.]+)\s")
-            If pctMatches.Count > 0 Then
+            lineMatches = Regex.Matches(output, "V:[\s]+([0-9\.]+)\s")
+            If lineMatches.Count > 0 Then
                 Try
-                    pctMatch = pctMatches.Item(0)
-                    Dim tValue As Double = Val(pctMatch.Groups(1).Value)
+                    lineMatch = lineMatches.Item(0)
+                    Dim tValue As Double = Val(lineMatch.Groups(1).Value)
                     ' Example: V: 30.0 with a length of 120 gives 25. If no ID_LENGTH line has
                     ' arrived yet, FileLength is 0, the result is Infinity or NaN, Convert.ToInt32
                     ' throws, and the inner Catch drops that sample.
                     tValue = tValue / FileLength * 100
-                    Dim proc(0) As Object
-                    proc(0) = Convert.ToInt32(tValue)
+                    Dim args(0) As Object
+                    args(0) = Convert.ToInt32(tValue)
                     If Not Me.IsHandleCreated Then Exit Sub
                     ' Output events arrive on a worker thread, so the TrackBar is changed only
                     ' through Invoke on the UI thread.
-                    Me.Invoke(New SetProgressType(AddressOf SetProgress), proc)
+                    Me.Invoke(New SetProgressType(AddressOf SetProgress), args)
                 Catch ex As Exception
 
                 End Try
@@ -190,7 +189,7 @@ Public Class Preview
             ' A command sent after the player has exited restarts it on the same file, and the
             ' command itself is dropped.
             If CurProc.HasExited Then
-                RunPLayer(p_File)
+                RunPlayer(p_File)
                 Exit Sub
             End If
             CurProc.StandardInput.WriteLine(command)

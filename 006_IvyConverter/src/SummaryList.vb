@@ -8,8 +8,8 @@ Public Class SummaryList
     Dim backgroundBrush As SolidBrush
     Dim lastOver As Integer = 0
 
-    Dim btl As Boolean = False
-    Dim btl2 As Boolean = False
+    Dim downloadsBackToList As Boolean = False
+    Dim libraryBackToList As Boolean = False
 
     Dim imageDownloads As Image
     Dim imageDownloadsOver
@@ -97,7 +97,7 @@ Public Class SummaryList
         ' DrawImage throws on a Nothing image. The empty catch then skips the remaining buttons
         ' but still lets the counter below be drawn.
         Try
-            If btl = False Then
+            If downloadsBackToList = False Then
                 If lastOver <> 1 Then
                     e.Graphics.DrawImage(imageDownloads, 1, 3, imageDownloads.Width, imageDownloads.Height)
                 Else
@@ -147,7 +147,7 @@ Public Class SummaryList
                 e.Graphics.DrawImage(imageImportDVDOver, 1, 135, imageImportDVDOver.Width, imageImportDVDOver.Height)
             End If
 
-            If btl2 = False Then
+            If libraryBackToList = False Then
                 If lastOver <> 9 Then
                     e.Graphics.DrawImage(imageLibrary, 1, 157, imageLibrary.Width, imageLibrary.Height)
                 Else
@@ -282,7 +282,7 @@ Public Class SummaryList
     ''' Swaps only the first button's images. A click there still raises summaryDownloadsClick.
     ''' </summary>
     Public Sub setBTL(ByVal value As Boolean)
-        btl = value
+        downloadsBackToList = value
         Me.Invalidate()
     End Sub
 
@@ -290,7 +290,7 @@ Public Class SummaryList
     ''' Swaps the library row's images. A click there still raises summaryLibraryClick.
     ''' </summary>
     Public Sub setLibraryBTL(ByVal value As Boolean)
-        btl2 = value
+        libraryBackToList = value
         Me.Invalidate()
     End Sub
 

@@ -27,9 +27,6 @@ Public Class UpdatePlugins
         UpdateComponents()
     End Sub
     Private Sub DownloadUpdate(ByVal uPart As Updates.UpdateComponent)
-        Dim tmpVer As String
-        tmpVer = uPart.remoteURL
-
         If Not IsInsideAppPath(uPart.localFile) Then
             CheckNextComponent()
             Return
@@ -76,18 +73,16 @@ Public Class UpdatePlugins
             Return
         End If
 
-        Dim updateu As Updates.UpdateComponent = Wizard.newPlugins.Item(curItem)
+        Dim component As Updates.UpdateComponent = Wizard.newPlugins.Item(curItem)
         If Wizard.lstNew.CheckedIndices.Contains(curItem - 1) Then
-            Me.lblComponent.Text = updateu.fullName
+            Me.lblComponent.Text = component.fullName
             Me.Refresh()
-            DownloadUpdate(updateu)
+            DownloadUpdate(component)
         Else
             CheckNextComponent()
         End If
     End Sub
     Private Sub UpdateComponents()
-        Dim wClient As New WebClient
-
         progOverall.Maximum = Wizard.lstNew.CheckedItems.Count * 100
         progOverall.Value = 0
         CheckNextComponent()
@@ -98,13 +93,13 @@ Public Class UpdatePlugins
         ByVal e As System.ComponentModel.AsyncCompletedEventArgs) _
         Handles dlPlugin.DownloadFileCompleted
 
-        Dim updateu As Updates.UpdateComponent = Wizard.newPlugins.Item(curItem)
+        Dim component As Updates.UpdateComponent = Wizard.newPlugins.Item(curItem)
         ' A failed or cancelled download queues nothing and its file is removed, so no broken
         ' plugin is installed or loaded.
         If e.Error Is Nothing And Not e.Cancelled Then
-            updateLog = updateLog & vbNewLine & updateu.updateLine
+            updateLog = updateLog & vbNewLine & component.updateLine
         Else
-            File.Delete(Path.Combine(GetAppPath, updateu.localFile))
+            File.Delete(Path.Combine(GetAppPath, component.localFile))
         End If
 
         progOverall.Tag += 100
@@ -116,10 +111,9 @@ Public Class UpdatePlugins
         ByVal e As System.Net.DownloadProgressChangedEventArgs) _
         Handles dlPlugin.DownloadProgressChanged
 
-        Dim bytesInOctets As Int32
-        bytesInOctets = progOverall.Tag
-        bytesInOctets = progOverall.Tag + e.ProgressPercentage
-        progOverall.Value = bytesInOctets
+        Dim overall As Int32
+        overall = progOverall.Tag + e.ProgressPercentage
+        progOverall.Value = overall
         Me.Refresh()
     End Sub
 End Class

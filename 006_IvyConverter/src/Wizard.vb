@@ -199,11 +199,9 @@ Public Class Wizard
     ''' Settings.EncoderProfile keeps its value.
     ''' </summary>
     Private Sub ChooseProfile(ByVal ProfileContains As String)
-        Dim EncoderProfile As EncoderProfile
         For Each profile As EncoderProfile In GetProfileList()
-            EncoderProfile = profile
-            If EncoderProfile.DisplayName.ToLower.Contains(ProfileContains.ToLower) Then
-                Settings.EncoderProfile = EncoderProfile.internalName
+            If profile.DisplayName.ToLower.Contains(ProfileContains.ToLower) Then
+                Settings.EncoderProfile = profile.internalName
                 Exit For
             End If
         Next
@@ -298,7 +296,6 @@ Public Class Wizard
         ' Created first, so a failed fetch still leaves an empty list to show.
         newPlugins = New Collection
         Try
-            Dim myUpdate As UpdateFile = GetUpdateFile()
             Dim u As UpdateFile = GetUpdateFile()
             For Each comp As UpdateComponent In u.updateComponents
                 If CheckNewPlugin(comp) Then

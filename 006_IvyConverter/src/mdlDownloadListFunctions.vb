@@ -182,7 +182,7 @@ Module mdlDownloadListFunctions
         Dim i As GLItem = Client.downloadList.Items.Item(itmID)
 
         Dim subitm As GLSubItem
-        subitm = i.SubItems.Item(3)
+        subitm = i.SubItems.Item(progressBarID)
 
         ' downloadListCreateProgress sets the Control of this same sub-item, so the next line gets
         ' the new bar.
@@ -194,7 +194,7 @@ Module mdlDownloadListFunctions
             prog.Value = progress
         End If
 
-        Client.downloadList.Items.Item(itmID).SubItems.Item(4).Text = PluginBase.PluginBase.kbToSpeed(speed)
+        Client.downloadList.Items.Item(itmID).SubItems.Item(speedBarID).Text = PluginBase.PluginBase.kbToSpeed(speed)
     End Sub
 
     Public Sub downloadListUpdateSize(ByVal uniqueID As String, ByVal done As Integer, ByVal total As Integer)
@@ -203,7 +203,7 @@ Module mdlDownloadListFunctions
 
         Dim i As GLItem = Client.downloadList.Items.Item(itmID)
 
-        Dim subitm As GLSubItem = i.SubItems.Item(5)
+        Dim subitm As GLSubItem = i.SubItems.Item(sizeBarID)
         subitm.Text = PluginBase.PluginBase.bytesToString(done) & "/" & PluginBase.PluginBase.bytesToString(total)
         ' The total is kept in Tag so downloadListComplete can show it as both done and total once
         ' the download ends.
@@ -216,9 +216,9 @@ Module mdlDownloadListFunctions
 
             Dim i As GLItem = Client.downloadList.Items.Item(itmID)
 
-            Dim subitm As GLSubItem = i.SubItems.Item(6)
+            Dim subitm As GLSubItem = i.SubItems.Item(statusBarID)
             ' A failed download clears the speed text so no old rate stays shown.
-            If status = "Error Downloading" Then i.SubItems.Item(4).Text = ""
+            If status = DownloadError Then i.SubItems.Item(speedBarID).Text = ""
             subitm.Text = status
         End If
 
@@ -233,17 +233,17 @@ Module mdlDownloadListFunctions
             Dim i As GLItem = Client.downloadList.Items.Item(itmID)
 
             Dim subitm As GLSubItem
-            subitm = i.SubItems.Item(3)
+            subitm = i.SubItems.Item(progressBarID)
             If subitm.Control Is Nothing Then downloadListCreateProgress(itmID)
 
             Dim prog As clsCustomProgress = subitm.Control
             prog.Value = 100
 
-            subitm = i.SubItems.Item(5)
+            subitm = i.SubItems.Item(sizeBarID)
             subitm.Text = PluginBase.PluginBase.bytesToString(subitm.Tag) & " / " & PluginBase.PluginBase.bytesToString(subitm.Tag)
 
-            subitm = i.SubItems.Item(6)
-            subitm.Text = "Completed"
+            subitm = i.SubItems.Item(statusBarID)
+            subitm.Text = Completed
         End If
 
         downloadListUpdateButtons()
@@ -254,10 +254,9 @@ Module mdlDownloadListFunctions
         ' Each over it would break the enumeration.
         Dim toDelete As New Collection
         For Each i As GLItem In Client.downloadList.Items
-            Select Case (i.SubItems.Item(6).Text)
-                ' These texts must match the status constants in mdlDownloadManager. Rows with any
-                ' other status, such as Paused or Downloading, stay in the list.
-                Case "Completed", "Error Downloading", "Unavailable Download", "Cancelled", "Error Encoding"
+            Select Case (i.SubItems.Item(statusBarID).Text)
+                ' Rows with any other status, such as Paused or Downloading, stay in the list.
+                Case Completed, DownloadError, DownloadUnavailable, Cancelled, EncodeError
                     toDelete.Add(i)
             End Select
         Next
@@ -279,7 +278,7 @@ Module mdlDownloadListFunctions
         Return info
     End Function
 
-#Region "M : Private"
+#Region "Private"
 
     ''' <summary>
     ''' This returns the row's position in the current item order, or -1 when no row has this ID.
@@ -288,7 +287,7 @@ Module mdlDownloadListFunctions
     Private Function downloadListFindItemID(ByVal uniqueID As String) As Integer
         Dim i As Integer = 0
         For Each itm As GLItem In Client.downloadList.Items
-            If itm.SubItems.Item(0).Text = uniqueID Then Return i
+            If itm.SubItems.Item(uniqueBarID).Text = uniqueID Then Return i
             i += 1
         Next
         Return -1
@@ -296,7 +295,7 @@ Module mdlDownloadListFunctions
 
     Private Sub downloadListCreateProgress(ByVal itemID As Integer)
         Dim i As GLItem = Client.downloadList.Items.Item(itemID)
-        Dim subitm As GLSubItem = i.SubItems.Item(3)
+        Dim subitm As GLSubItem = i.SubItems.Item(progressBarID)
         Dim prog As New clsCustomProgress
         With prog
             .MaximumSize = New Size(10000, 20)

@@ -1,6 +1,6 @@
 Public Module mdlDownloadManager
 
-#Region "M : Download"
+#Region "Download"
     ''' <summary>
     ''' IsInQueue checks keys, so entries must be added with the UniqueID as their key.
     ''' </summary>
@@ -155,7 +155,7 @@ Public Module mdlDownloadManager
         End Try
     End Sub
 
-#Region "B : Check / Add : vitem "
+#Region "Check / Add : vItem"
 
     Public Function IsLocalFile(ByVal vItem As PluginBase.PluginBase.videoItem) As Boolean
         If vItem.parentSite = "local" Then Return True
@@ -178,34 +178,34 @@ Public Module mdlDownloadManager
         dlList = dlList + vbCrLf + vItem.UniqueID() + ";" + endPath
 
         mdlDishWasher.IncreaseDemoUses()
-        Dim S As New IO.StreamWriter(GetDLListFile, True)
-        S.Write(vbCrLf + vItem.UniqueID() + ";" + endPath)
-        S.Close()
+        Dim writer As New IO.StreamWriter(GetDLListFile, True)
+        writer.Write(vbCrLf + vItem.UniqueID() + ";" + endPath)
+        writer.Close()
     End Sub
     Private Sub CheckDownloadedFileTasks(ByVal vItem As PluginBase.PluginBase.videoItem)
-        Dim fullFilenameTemp As String = GetDownloadPath(vItem, False)
+        Dim fullFilename As String = GetDownloadPath(vItem, False)
 
         'add extension (e.g. .flv)
         Try
             ' File.Move throws when the target exists, so an old copy is deleted first. On an error
             ' nothing is recorded or added to the library.
-            If IO.File.Exists(fullFilenameTemp & "." & vItem.fileExt) Then IO.File.Delete(fullFilenameTemp & "." & vItem.fileExt)
-            IO.File.Move(fullFilenameTemp, fullFilenameTemp & "." & vItem.fileExt)
+            If IO.File.Exists(fullFilename & "." & vItem.fileExt) Then IO.File.Delete(fullFilename & "." & vItem.fileExt)
+            IO.File.Move(fullFilename, fullFilename & "." & vItem.fileExt)
         Catch ex As Exception
             mdlLog.Log("Renaming the encoded file failed : " & ex.ToString)
             Exit Sub
         End Try
 
-        fullFilenameTemp = fullFilenameTemp & "." & vItem.fileExt
+        fullFilename = fullFilename & "." & vItem.fileExt
 
         ' The path returned here, not the downloaded one, is what gets recorded and added to the
         ' library.
-        fullFilenameTemp = VideoOutput.mdlCheckOutput.CheckOutputFile(fullFilenameTemp, vItem)
+        fullFilename = VideoOutput.mdlCheckOutput.CheckOutputFile(fullFilename, vItem)
 
         'complete dl
-        AddToDownloaded(vItem, fullFilenameTemp)
+        AddToDownloaded(vItem, fullFilename)
 
-        mdlLibrary.addToLibrary(vItem.name, fullFilenameTemp)
+        mdlLibrary.addToLibrary(vItem.name, fullFilename)
     End Sub
 
     Public Function IsDownloaded(ByVal vItem As PluginBase.PluginBase.videoItem) As Boolean
@@ -240,52 +240,52 @@ Public Module mdlDownloadManager
 #End Region
 #End Region
 
-#Region "B : Addresses : vItem"
+#Region "Addresses : vItem"
 
     Public Function GetDownloadPath(ByVal vItem As PluginBase.PluginBase.videoItem, Optional ByVal TempFile As Boolean = True) As String
         'for dvd return source always
         If TempFile And vItem.parentSite = "dvd" Then Return vItem.source
 
-        Dim foldr As String = ""
+        Dim folder As String = ""
         Dim downloadFile As String
         If TempFile Then
             ' A local item's own source is returned, since combining with an empty folder leaves
             ' it unchanged.
             If vItem.parentSite = "local" Then
-                foldr = ""
+                folder = ""
                 downloadFile = vItem.source
             Else
                 downloadFile = vItem.UniqueID & ".download"
-                foldr = mdlPublic.GetTempVideosFolder()
+                folder = mdlPublic.GetTempVideosFolder()
             End If
 
         Else
             downloadFile = mdlQueues.cleanTitle(vItem.name).Trim
             ' Titles are cut to 21 characters, then trimmed. "A Very Long Title For This Clip"
             ' with ID x1 becomes "A Very Long Title For - x1.vc".
-            If downloadFile.Length > 20 + 1 Then downloadFile = downloadFile.Substring(0, 20 + 1).Trim
+            If downloadFile.Length > 21 Then downloadFile = downloadFile.Substring(0, 21).Trim
             downloadFile = downloadFile & " - " & vItem.UniqueID & ".vc"
-            foldr = mdlPublic.GetVideosFolder()
+            folder = mdlPublic.GetVideosFolder()
 
         End If
 
-        Return IO.Path.Combine(foldr, downloadFile)
+        Return IO.Path.Combine(folder, downloadFile)
     End Function
 
     Public Function GetThumbnailPath(ByVal vItem As PluginBase.PluginBase.videoItem, Optional ByVal TempFile As Boolean = False) As String
-        Dim foldr As String = ""
+        Dim folder As String = ""
         Dim downloadFile As String
         downloadFile = vItem.UniqueID & ".thmb"
-        foldr = mdlPublic.GetTempThumbFolder()
+        folder = mdlPublic.GetTempThumbFolder()
 
         If TempFile Then downloadFile = downloadFile & ".tmp"
 
-        Return IO.Path.Combine(foldr, downloadFile)
+        Return IO.Path.Combine(folder, downloadFile)
 
     End Function
 #End Region
 
-#Region "B : Const : Status"
+#Region "Status texts"
     ''' <summary>
     ''' downloadListClean and downloadListChangeStatus compare these texts literally, so changing
     ''' them changes which rows they match.

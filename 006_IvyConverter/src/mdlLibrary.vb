@@ -292,26 +292,26 @@ Module mdlLibrary
         IO.Path.DirectorySeparatorChar)) & ".png" & """"
         Dim path As String = GetAppPath() & "\ffmpeg\ffmpeg.exe"
 
-        Dim Process As New System.Diagnostics.Process
-        Process.StartInfo.CreateNoWindow = True
-        Process.EnableRaisingEvents = True
-        Process.StartInfo.WorkingDirectory = GetAppPath()
-        Process.StartInfo.Arguments = args
-        Process.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
-        Process.StartInfo.FileName = path
-        Process.StartInfo.UseShellExecute = False
-        Process.Start()
+        Dim ffmpeg As New System.Diagnostics.Process
+        ffmpeg.StartInfo.CreateNoWindow = True
+        ffmpeg.EnableRaisingEvents = True
+        ffmpeg.StartInfo.WorkingDirectory = GetAppPath()
+        ffmpeg.StartInfo.Arguments = args
+        ffmpeg.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
+        ffmpeg.StartInfo.FileName = path
+        ffmpeg.StartInfo.UseShellExecute = False
+        ffmpeg.Start()
         Try
-            Process.PriorityClass = ProcessPriorityClass.BelowNormal
+            ffmpeg.PriorityClass = ProcessPriorityClass.BelowNormal
         Catch ex As Exception
         End Try
         ' The wait pumps the message loop so the form keeps redrawing. Other UI events can run
         ' during this wait.
-        Do While Process.HasExited = False
+        Do While ffmpeg.HasExited = False
             Application.DoEvents()
             System.Threading.Thread.Sleep(10)
         Loop
-        Process.Dispose()
+        ffmpeg.Dispose()
         ' check the filesize
         Try
             ' An empty PNG is deleted, but its path is still returned and stored.
@@ -329,26 +329,26 @@ Module mdlLibrary
         args = "-frames 0 -vo completelyrandomthing -ao null -identify """ & filename & """"
         Dim path = GetAppPath() & "\mplayer\mplayer.exe"
 
-        Dim Process As New System.Diagnostics.Process
-        Process.StartInfo.CreateNoWindow = True
-        Process.EnableRaisingEvents = True
-        Process.StartInfo.WorkingDirectory = GetAppPath()
-        Process.StartInfo.Arguments = args
-        Process.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
-        Process.StartInfo.FileName = path
-        Process.StartInfo.UseShellExecute = False
-        Process.StartInfo.RedirectStandardOutput = True
+        Dim mplayer As New System.Diagnostics.Process
+        mplayer.StartInfo.CreateNoWindow = True
+        mplayer.EnableRaisingEvents = True
+        mplayer.StartInfo.WorkingDirectory = GetAppPath()
+        mplayer.StartInfo.Arguments = args
+        mplayer.StartInfo.WindowStyle = ProcessWindowStyle.Maximized
+        mplayer.StartInfo.FileName = path
+        mplayer.StartInfo.UseShellExecute = False
+        mplayer.StartInfo.RedirectStandardOutput = True
         ' Standard error is not read, so it is not redirected: a full pipe would stop the player.
-        Process.StartInfo.RedirectStandardError = False
-        Process.Start()
+        mplayer.StartInfo.RedirectStandardError = False
+        mplayer.Start()
 
         Try
-            Process.PriorityClass = ProcessPriorityClass.BelowNormal
+            mplayer.PriorityClass = ProcessPriorityClass.BelowNormal
         Catch ex As Exception
         End Try
 
-        data = Process.StandardOutput.ReadToEnd()
-        Process.Dispose()
+        data = mplayer.StandardOutput.ReadToEnd()
+        mplayer.Dispose()
         ' mplayer's -identify output includes ID_LENGTH=<seconds>. If that line is absent, an
         ' empty string is returned.
         dur = System.Text.RegularExpressions.Regex.Match(data, "ID_LENGTH=([\d\.]*)").Groups.Item(1).Value

@@ -192,7 +192,7 @@ Module mdlListFunctions
             Exit Sub
         End If
 
-        internalListCompleteProgress(itemID, "Completed")
+        internalListCompleteProgress(itemID, Completed)
     End Sub
 
     ''' <summary>
@@ -304,7 +304,7 @@ Module mdlListFunctions
             Exit Sub
         End If
 
-        internalListChangeThumb(CStr(itemID), uniqueID, thumbFilename)
+        internalListChangeThumb(itemID, uniqueID, thumbFilename)
     End Sub
 
     ''' <summary>
@@ -421,7 +421,7 @@ Module mdlListFunctions
     ''' </summary>
     Private Sub internalListChangeAction(ByVal itemID As Integer, ByVal action As String)
         Dim lItem As GLItem = Client.currentList.Items(itemID)
-        Dim downloadingItem As GLSubItem = lItem.SubItems(3)
+        Dim downloadingItem As GLSubItem = lItem.SubItems(statusBarID)
 
         If downloadingItem.Text.IndexOf(vbCrLf) >= 0 Then
             downloadingItem.Text = action & downloadingItem.Text.Substring(downloadingItem.Text.IndexOf(vbCrLf))
@@ -440,15 +440,15 @@ Module mdlListFunctions
         End If
 
         ' Cells must be added in column order, seven in total.
-        Dim returnValue As New GLItem
+        Dim newItem As New GLItem
         Dim glSub As New GLSubItem
         glSub.Text = "Stat"
-        returnValue.SubItems.Add(glSub)
+        newItem.SubItems.Add(glSub)
 
         glSub = New GLSubItem
         glSub.ImageAlignment = HorizontalAlignment.Center
         glSub.ImageIndex = Client.thumbList.Images.IndexOfKey("default")
-        returnValue.SubItems.Add(glSub)
+        newItem.SubItems.Add(glSub)
 
         glSub = New GLSubItem
         ' Details lists the name, "(duration)", the rating unless it is "0", and the views with
@@ -467,7 +467,7 @@ Module mdlListFunctions
             glSub.Text &= FormatNumber(views, 0).ToString.Trim & " views"
         End If
 
-        returnValue.SubItems.Add(glSub)
+        newItem.SubItems.Add(glSub)
 
         glSub = New GLSubItem
         If IsDownloaded(vItem) Then
@@ -475,31 +475,31 @@ Module mdlListFunctions
         Else
             glSub.Text = ""
         End If
-        returnValue.SubItems.Add(glSub)
+        newItem.SubItems.Add(glSub)
 
         glSub = New GLSubItem
         glSub.Text = vItemUniqueTag
-        returnValue.SubItems.Add(glSub)
+        newItem.SubItems.Add(glSub)
 
         glSub = New GLSubItem()
         ' The count before Add is the zero-based position of the new row. The same value seeds
         ' both InitialSort and Sort.
         glSub.Text = Client.currentList.Items.Count.ToString
-        returnValue.SubItems.Add(glSub)
+        newItem.SubItems.Add(glSub)
 
         glSub = New GLSubItem()
         glSub.Text = Client.currentList.Items.Count.ToString
-        returnValue.SubItems.Add(glSub)
+        newItem.SubItems.Add(glSub)
 
         ' listUpdateButtons, listGetSelected and listSort read the videoItem back from Tag.
-        returnValue.Tag = vItem
+        newItem.Tag = vItem
 
-        Client.currentList.Items.Add(returnValue)
+        Client.currentList.Items.Add(newItem)
     End Sub
 
     Private Sub internalListCreateProgress(ByVal itemID As Integer)
         Dim lItem As GLItem = Client.currentList.Items(itemID)
-        Dim downloadingItem As GLSubItem = lItem.SubItems(3)
+        Dim downloadingItem As GLSubItem = lItem.SubItems(statusBarID)
         Dim tmpProgressBar As clsCustomProgress = New clsCustomProgress
 
         tmpProgressBar.MaximumSize = New Size(10000, 20)
@@ -515,7 +515,7 @@ Module mdlListFunctions
     Private Sub internalListUpdateProgress(ByVal itemID As Integer, ByVal action As String, ByVal percent As Integer, _
     Optional ByVal amount As String = Nothing, Optional ByVal total As String = Nothing, Optional ByVal speed As Long = 0)
         Dim lItem As GLItem = Client.currentList.Items(itemID)
-        Dim downloadingItem As GLSubItem = lItem.SubItems(3)
+        Dim downloadingItem As GLSubItem = lItem.SubItems(statusBarID)
 
         If downloadingItem.Control Is Nothing Then
             internalListCreateProgress(itemID)
@@ -550,7 +550,7 @@ Module mdlListFunctions
 
     Private Sub internalListCompleteProgress(ByVal itemID As Integer, ByVal text As String)
         Dim lItem As GLItem = Client.currentList.Items(itemID)
-        Dim downloadingItem As GLSubItem = lItem.SubItems(3)
+        Dim downloadingItem As GLSubItem = lItem.SubItems(statusBarID)
 
         If Not downloadingItem.Control Is Nothing Then
             Dim ctrl As clsCustomProgress = CType(downloadingItem.Control, clsCustomProgress)
@@ -574,14 +574,14 @@ Module mdlListFunctions
     ''' If the image file is missing or unreadable, the error is swallowed and the row keeps the
     ''' default image. The image is keyed by uniqueID.
     ''' </summary>
-    Private Sub internalListChangeThumb(ByVal itemID As String, ByVal uniqueID As String, ByVal thumbFilename As String)
+    Private Sub internalListChangeThumb(ByVal itemID As Integer, ByVal uniqueID As String, ByVal thumbFilename As String)
         Try
             ' The list keeps a copy, so the file is released at once.
             Using thumb As Image = Image.FromFile(thumbFilename)
                 Client.thumbList.Images.Add(uniqueID, New Bitmap(thumb))
             End Using
 
-            Dim lItem As GLItem = Client.currentList.Items(CInt(itemID))
+            Dim lItem As GLItem = Client.currentList.Items(itemID)
             Dim thumbItem As GLSubItem = lItem.SubItems(1)
             thumbItem.ImageIndex = Client.thumbList.Images.IndexOfKey(uniqueID)
         Catch ex As Exception

@@ -2,7 +2,7 @@ Imports PluginBase.PluginBase
 Imports System.IO
 Imports System.Xml.Serialization
 Public Module mdlQueues
-#Region "Nonsense"
+#Region "Types"
     Public Enum QueueItemType
         Download = 1
         Encode = 2
@@ -75,30 +75,29 @@ Public Module mdlQueues
     ''' saved.
     ''' </summary>
     Public Sub SaveQueues()
-        Dim KItems As New ArrayList
+        Dim savedItems As New ArrayList
         For Each o As Object In curDownloads
-            KItems.Add(New GenQueueSaveType(o.qItem))
+            savedItems.Add(New GenQueueSaveType(o.qItem))
         Next
         For Each o As Object In curEncodes
-            KItems.Add(New GenQueueSaveType(o.qItem))
+            savedItems.Add(New GenQueueSaveType(o.qItem))
         Next
         For Each o As Object In DownloadQueue
             Dim k As GenQueueItemType = o
-            KItems.Add(New GenQueueSaveType(k))
+            savedItems.Add(New GenQueueSaveType(k))
         Next
         For Each o As Object In EncodeQueue
             Dim k As GenQueueItemType = o
-            KItems.Add(New GenQueueSaveType(k))
+            savedItems.Add(New GenQueueSaveType(k))
         Next
 
-        Dim tmp As New GenQueueSaveType
         ' The element type must be given as an extra type, or serializing an ArrayList of
         ' structures throws.
-        Dim NameSpaces(0) As Type
-        NameSpaces(0) = tmp.GetType
-        Dim xSerializer As XmlSerializer = New XmlSerializer(KItems.GetType, NameSpaces)
+        Dim extraTypes(0) As Type
+        extraTypes(0) = GetType(GenQueueSaveType)
+        Dim xSerializer As XmlSerializer = New XmlSerializer(savedItems.GetType, extraTypes)
         Dim sw As New StringWriter()
-        xSerializer.Serialize(sw, KItems)
+        xSerializer.Serialize(sw, savedItems)
         ProjectSettings.Settings.QueueState = sw.ToString
         ProjectSettings.Settings.applyChanges()
     End Sub
@@ -253,11 +252,11 @@ Public Module mdlQueues
         k.Type = QueueItemType.Thumbnail
         mdlQueues.AddToQueue(k, UpdateProgress, vItem)
     End Sub
-    Public Sub AddEncodeToQueue(ByVal UpdateProgress As PluginBase.PluginBase.UpdateProgressDelegate, ByVal viTem As PluginBase.PluginBase.videoItem, ByVal ProfileToUse As String)
+    Public Sub AddEncodeToQueue(ByVal UpdateProgress As PluginBase.PluginBase.UpdateProgressDelegate, ByVal vItem As PluginBase.PluginBase.videoItem, ByVal ProfileToUse As String)
         Dim k As New GenQueueItemType
         k.Type = QueueItemType.Encode
         k.dlItemURl = ProfileToUse
-        mdlQueues.AddToQueue(k, UpdateProgress, viTem)
+        mdlQueues.AddToQueue(k, UpdateProgress, vItem)
     End Sub
     ''' <summary>
     ''' Deletes the source only for downloaded items, and only when the setting is on. This is the
@@ -329,11 +328,11 @@ Public Module mdlQueues
         Dim qItem As GenQueueItemType = DownloadQueue(1)
         DownloadQueue.Remove(1)
         mdlLog.Log("Starting download : " & qItem.dlItemURl)
-        Dim KKK As New curDownloadType
-        KKK.qItem = qItem
-        KKK.downloadItem = New Downloader.clsDownload(qItem.dlItemURl, qItem.UpdateProgress, qItem.vItem, False)
-        KKK.downloadItem.StartToFile(mdlDownloadManager.GetDownloadPath(qItem.vItem, True))
-        curDownloads.Add(KKK, qItem.vItem.UniqueID)
+        Dim running As New curDownloadType
+        running.qItem = qItem
+        running.downloadItem = New Downloader.clsDownload(qItem.dlItemURl, qItem.UpdateProgress, qItem.vItem, False)
+        running.downloadItem.StartToFile(mdlDownloadManager.GetDownloadPath(qItem.vItem, True))
+        curDownloads.Add(running, qItem.vItem.UniqueID)
     End Sub
     Private Sub StartTopEncode()
         Dim qItem As GenQueueItemType = EncodeQueue(1)
@@ -341,12 +340,12 @@ Public Module mdlQueues
         ' download path.
         Dim Input As String = mdlDownloadManager.GetDownloadPath(qItem.vItem, True)
         EncodeQueue.Remove(1)
-        Dim KKK As New curEncodeType
-        KKK.qItem = qItem
-        KKK.encodeItem = New Encoder.clsEncoder(qItem.vItem, qItem.UpdateProgress)
+        Dim running As New curEncodeType
+        running.qItem = qItem
+        running.encodeItem = New Encoder.clsEncoder(qItem.vItem, qItem.UpdateProgress)
         ' Tracked before Encode starts, so a completion raised during Encode finds its entry.
-        curEncodes.Add(KKK, qItem.vItem.UniqueID)
-        KKK.encodeItem.Encode(Input, mdlDownloadManager.GetDownloadPath(qItem.vItem, False), cleanTitle(qItem.vItem.name), qItem.vItem.format, qItem.dlItemURl)
+        curEncodes.Add(running, qItem.vItem.UniqueID)
+        running.encodeItem.Encode(Input, mdlDownloadManager.GetDownloadPath(qItem.vItem, False), cleanTitle(qItem.vItem.name), qItem.vItem.format, qItem.dlItemURl)
     End Sub
     ''' <summary>
     ''' Finally lets the next queued encode start even when the key is missing.
@@ -386,8 +385,8 @@ Public Module mdlQueues
     ''' " becomes "Clip Part 2".
     ''' </summary>
     Public Function cleanTitle(ByVal str As String) As String
-        Dim regex1 As New System.Text.RegularExpressions.Regex("[^a-zA-Z0-9_\- ]")
-        str = regex1.Replace(str, "")
+        Dim notAllowed As New System.Text.RegularExpressions.Regex("[^a-zA-Z0-9_\- ]")
+        str = notAllowed.Replace(str, "")
         Return str.Trim()
     End Function
 #End Region

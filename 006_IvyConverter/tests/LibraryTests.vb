@@ -159,7 +159,7 @@ Public Class LibraryTests
                     dialog.driveList.SelectedItem = "X:\"
                 End Sub)
             Assert.True(WaitUntil(Function() dialog.titleSelect.Enabled And dialog.titleSelect.Items.Count > 1, 20))
-            Assert.False(Read(Function() dialog.nodvdonoz.Visible))
+            Assert.False(Read(Function() dialog.noDVDLbl.Visible))
             Run(Sub()
                     dialog.dvdname.Text = "Test DVD"
                     dialog.titleSelect.SelectedItem = dialog.titleSelect.Items.Cast(Of String).Single(Function(t) t.Contains(" - 130s"))
