@@ -63,7 +63,6 @@ Public Class Automate
 
     Private Sub removeRule(ByVal sender As QueryBox)
         'shift all the controls up if they're below the current one
-        Dim shiftUp As Boolean = False
         Dim i As Integer
         ' Top is read before Dispose, which takes the box out of the panel.
         Dim senderTop As Integer = sender.Top
@@ -104,8 +103,7 @@ Public Class Automate
 
             'add all the rules back in
             j = 0
-            For Each s As automateRule In rules
-                Dim rule As automateRule = CType(s, automateRule)
+            For Each rule As automateRule In rules
                 Dim ctr As QueryBox = pnlRules.Controls(RulePrefix & j.ToString)
 
                 ' Rules without an action are skipped and take no row.

@@ -1,5 +1,4 @@
 Public Class LibraryMain
-    Private Const PI As Integer = 3
     Private Const ITEMS_PER_PAGE As Integer = 99
 
     Public Sub Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -12,7 +12,7 @@ Public Class SummaryList
     Dim libraryBackToList As Boolean = False
 
     Dim imageDownloads As Image
-    Dim imageDownloadsOver
+    Dim imageDownloadsOver As Image
     Dim imageBtl As Image
     Dim imageBtlOver As Image
     Dim imageAutomate As Image

@@ -11,21 +11,21 @@ Module mdlCache
     Private Sub clearCacheStart()
         ' The page cache lives under the app folder's Cache directory; thumbnails and videos live
         ' under Temp.
-        Dim AppPath As Object = GetAppPath()
+        Dim AppPath As String = GetAppPath()
         Dim pageCache As String = Path.Combine(AppPath, "Cache")
-        destroyStuff(pageCache, ProjectSettings.Settings.maxPageCacheSize)
+        trimCacheFolder(pageCache, ProjectSettings.Settings.maxPageCacheSize)
 
 
-        Dim bitsCache As String = Path.Combine(AppPath, "Temp")
-        Dim thumbCache As String = Path.Combine(bitsCache, "Thumbnails")
-        destroyStuff(thumbCache, ProjectSettings.Settings.maxThumbnailCacheSize)
+        Dim tempFolder As String = Path.Combine(AppPath, "Temp")
+        Dim thumbCache As String = Path.Combine(tempFolder, "Thumbnails")
+        trimCacheFolder(thumbCache, ProjectSettings.Settings.maxThumbnailCacheSize)
 
-        Dim videoCache As String = Path.Combine(bitsCache, "Videos")
-        destroyStuff(videoCache, ProjectSettings.Settings.maxVideoCacheSize)
+        Dim videoCache As String = Path.Combine(tempFolder, "Videos")
+        trimCacheFolder(videoCache, ProjectSettings.Settings.maxVideoCacheSize)
 
     End Sub
 
-    Private Sub destroyStuff(ByVal folderPath As String, ByVal MaxSizeMB As Integer)
+    Private Sub trimCacheFolder(ByVal folderPath As String, ByVal MaxSizeMB As Integer)
         Dim folderSize As Decimal
         Dim MaxSizeBytes As Decimal
 
