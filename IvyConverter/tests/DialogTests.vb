@@ -47,7 +47,14 @@ Public Class DialogTests
                 Global.IvyConverter.My.MyProject.Forms.Options.btnCleanCache.PerformClick()
                 Global.IvyConverter.My.MyProject.Forms.Options.btnCancel.PerformClick()
             End Sub)
-        Assert.True(WaitUntil(Function() New DirectoryInfo(cache).GetFiles().Sum(Function(f) f.Length) <= Settings.maxPageCacheSize * 1048576L, 10))
+        Assert.True(WaitUntil(Function()
+                                  Try
+                                      Return New DirectoryInfo(cache).GetFiles().Sum(Function(f) f.Length) <= Settings.maxPageCacheSize * 1048576L
+                                  Catch ex As FileNotFoundException
+                                      ' deleted by the cleaning while it was counted: count again
+                                      Return False
+                                  End Try
+                              End Function, 10))
         Assert.True(File.Exists(recent))
         File.Delete(recent)
     End Sub
