@@ -7,7 +7,6 @@ Imports System.Text
 ''' copy's own command line is raised first, with source "CommandLine".
 ''' </summary>
 Public Class clsMessageServer
-    Const PortUsed As Long = 0
     ''' <summary>
     ''' For TCP messages this is raised on the listener thread, so handlers that touch forms must
     ''' marshal to the UI thread.
