@@ -14,7 +14,9 @@ export MONO_IOMAP=all MONO_REGISTRY_PATH="$work/registry" PATH="$PWD/stubs/bin:$
 total=0; failed=0
 cd "$work/app"
 for dll in *Tests.dll; do
-    out=$(timeout -s QUIT -k 20 900 mono xunit.console.exe "$dll" -noshadow -noappdomain -parallel none 2>&1)
+    # into a file, not through $(...): a process that a runner ending abnormally leaves behind keeps a pipe open
+    timeout -s QUIT -k 20 900 mono xunit.console.exe "$dll" -noshadow -noappdomain -parallel none >"$work/out.txt" 2>&1
+    out=$(cat "$work/out.txt")
     echo "$out" | grep -v -E '^\s+at |^\s*$'
     line=$(echo "$out" | grep -E "^\s+${dll%.dll}\s+Total:" | tail -1)
     if [ -z "$line" ]; then echo "$dll: no totals (runner ended abnormally)"; failed=$((failed + 1)); continue; fi

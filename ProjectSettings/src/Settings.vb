@@ -9,6 +9,9 @@ Public Class Settings
     Private Shared loadedInitially As Boolean = False
     Private Shared SettingIndex As New ArrayList
     Private Shared SettingValues As New ArrayList
+    ' Taken by every read, set and reload, so that a reader on another thread sees the whole store
+    ' before or after a reload, never a part of it.
+    Private Shared ReadOnly storeLock As New Object
 
     Public Shared Property ProjectName() As String
         Get
@@ -347,31 +350,35 @@ Public Class Settings
     ''' rather than throwing, but an empty string fails to convert to a number.
     ''' </summary>
     Public Shared Function getSetting(ByVal settingName As String) As Object
-        loadFileInitially()
-        Dim x As Integer = SettingIndex.IndexOf(settingName)
-        If x = -1 Then
-            Return Nothing
-        Else
-            Return SettingValues(x)
-        End If
+        SyncLock storeLock
+            loadFileInitially()
+            Dim x As Integer = SettingIndex.IndexOf(settingName)
+            If x = -1 Then
+                Return Nothing
+            Else
+                Return SettingValues(x)
+            End If
+        End SyncLock
     End Function
 
     Public Shared Sub setSetting(ByVal settingName As String, ByVal settingValue As String, Optional ByVal OnlyAddIfNonExistant As Boolean = False)
-        loadFileInitially()
-        Dim x As Integer = SettingIndex.IndexOf(settingName)
-        If x = -1 Then
-            SettingIndex.Add(settingName)
-            SettingValues.Add(settingValue)
-        Else
-            ' When OnlyAddIfNonExistant is True, an existing value is kept and only new keys are
-            ' added.
-            If OnlyAddIfNonExistant = False Then
-                SettingValues(x) = settingValue
+        SyncLock storeLock
+            loadFileInitially()
+            Dim x As Integer = SettingIndex.IndexOf(settingName)
+            If x = -1 Then
+                SettingIndex.Add(settingName)
+                SettingValues.Add(settingValue)
             Else
-                'do nothing - because value already set here
-            End If
+                ' When OnlyAddIfNonExistant is True, an existing value is kept and only new keys are
+                ' added.
+                If OnlyAddIfNonExistant = False Then
+                    SettingValues(x) = settingValue
+                Else
+                    'do nothing - because value already set here
+                End If
 
-        End If
+            End If
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -407,12 +414,14 @@ Public Class Settings
     Private Shared Sub loadFile()
         ' The flag must be set before loading, because loadSettingFile calls setSetting, which
         ' calls loadFileInitially. Setting it afterwards would recurse without end.
-        loadedInitially = True
-        SettingIndex = New ArrayList
-        SettingValues = New ArrayList
-        'first load default settings
-        loadSettingFile(IO.Path.Combine(My.Application.Info.DirectoryPath, "settingsDefault.txt"))
-        loadSettingFile(IO.Path.Combine(My.Application.Info.DirectoryPath, "settings.txt"))
+        SyncLock storeLock
+            loadedInitially = True
+            SettingIndex = New ArrayList
+            SettingValues = New ArrayList
+            'first load default settings
+            loadSettingFile(IO.Path.Combine(My.Application.Info.DirectoryPath, "settingsDefault.txt"))
+            loadSettingFile(IO.Path.Combine(My.Application.Info.DirectoryPath, "settings.txt"))
+        End SyncLock
     End Sub
     Private Shared Sub loadSettingFile(ByVal filename As String)
         Dim fileText As String

@@ -67,4 +67,25 @@ Public Class SettingsTests
             Reset()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AReadOnAnotherThreadSeesTheWholeStoreWhileItReloads()
+        Reset()
+        Dim failure As String = Nothing
+        Dim stopAt As Date = Now.AddSeconds(3)
+        Dim reader As New Thread(Sub()
+                                     Try
+                                         Do While failure Is Nothing AndAlso Now < stopAt
+                                             If Settings.getSetting("DownloadLimit") <> "2" Then failure = "a reload showed no DownloadLimit"
+                                         Loop
+                                     Catch ex As Exception
+                                         failure = ex.ToString
+                                     End Try
+                                 End Sub)
+        reader.Start()
+        Do While reader.IsAlive
+            Settings.cancelChanges()
+        Loop
+        Assert.Null(failure)
+    End Sub
 End Class
