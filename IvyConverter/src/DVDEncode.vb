@@ -350,13 +350,15 @@ Public Class DVDEncode
 
     ''' <summary>
     ''' Exited is raised off the GUI thread because EnableRaisingEvents is set, so the reset is
-    ''' marshalled with Invoke. Errors are swallowed in case the form is closing at the same time.
+    ''' marshalled with BeginInvoke, which does not wait: the process holds its lock while Exited
+    ''' runs, and ResetPlayback's Dispose takes that lock on the GUI thread. Errors are swallowed in
+    ''' case the form is closing at the same time.
     ''' </summary>
     Private Sub CurProc_Exited(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurProc.Exited
         Log("Mplayer died...")
         Try
             If Me.IsHandleCreated Then
-                Me.Invoke(New ThreadStart(AddressOf ResetPlayback))
+                Me.BeginInvoke(New ThreadStart(AddressOf ResetPlayback))
             End If
         Catch ex As Exception
 

@@ -111,9 +111,11 @@ Public Class Preview
     End Sub
     Private Sub CurProc_Exited(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurProc.Exited
         Try
-            ' Invoke throws if the form has no handle, for example after it has closed.
+            ' BeginInvoke throws if the form has no handle, for example after it has closed. It does
+            ' not wait: the process holds its lock while Exited runs, and RunPlayer's Dispose takes
+            ' that lock on the UI thread.
             If Not Me.IsHandleCreated Then Exit Sub
-            Me.Invoke(New Threading.ThreadStart(AddressOf ResetPlayback))
+            Me.BeginInvoke(New Threading.ThreadStart(AddressOf ResetPlayback))
         Catch ex As Exception
 
         End Try

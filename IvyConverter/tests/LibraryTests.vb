@@ -143,8 +143,10 @@ Public Class LibraryTests
         ' the drive "X:\" is a DVD-Video folder "X:" in the application folder, where the program runs mplayer
         Dim folder As String = Path.Combine(AppDir, "X:")
         Dim title As String = Path.Combine(Path.GetTempPath(), "ivy-dvd-" & Guid.NewGuid.ToString("N") & ".mpg")
+        Dim shortTitle As String = title & "-short.mpg"
         Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=130:size=352x288:rate=25 -f lavfi -i sine=duration=130 -target pal-dvd -s 352x288 -b:v 500k """ & title & """").WaitForExit()
-        Dim author As New ProcessStartInfo("dvdauthor", "-o """ & folder & """ -t """ & title & """") With {.UseShellExecute = False, .RedirectStandardError = True}
+        Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=3:size=352x288:rate=25 -f lavfi -i sine=duration=3 -target pal-dvd -s 352x288 -b:v 500k """ & shortTitle & """").WaitForExit()
+        Dim author As New ProcessStartInfo("dvdauthor", "-o """ & folder & """ -t """ & title & """ -t """ & shortTitle & """") With {.UseShellExecute = False, .RedirectStandardError = True}
         author.EnvironmentVariables("VIDEO_FORMAT") = "PAL"
         Process.Start(author).StandardError.ReadToEnd()
         author.Arguments = "-o """ & folder & """ -T"
@@ -160,6 +162,22 @@ Public Class LibraryTests
                 End Sub)
             Assert.True(WaitUntil(Function() dialog.titleSelect.Enabled And dialog.titleSelect.Items.Count > 1, 20))
             Assert.False(Read(Function() dialog.noDVDLbl.Visible))
+            ' the shortest title's preview plays to its end, twice: the dialog answers after its player ended, and
+            ' Play starts a new one
+            Run(Sub() dialog.titleSelect.SelectedItem = dialog.titleSelect.Items.Cast(Of String).Single(Function(t) t.Contains(" - 3s")))
+            Assert.True(WaitUntil(Function() dialog.btnPlay.Enabled, 20))
+            For Each play As Integer In {1, 2}
+                Run(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dialog.btnPlay, {EventArgs.Empty}))
+                Dim ended As Boolean = False
+                For i As Integer = 1 To 100
+                    Dim asked As IAsyncResult = dialog.BeginInvoke(New Func(Of Boolean)(Function() dialog.btnPause.Visible))
+                    Assert.True(asked.AsyncWaitHandle.WaitOne(10000), "the dialog no longer answers")
+                    ended = Not CBool(dialog.EndInvoke(asked))
+                    If ended Then Exit For
+                    Thread.Sleep(200)
+                Next
+                Assert.True(ended)
+            Next
             Run(Sub()
                     dialog.dvdname.Text = "Test DVD"
                     dialog.titleSelect.SelectedItem = dialog.titleSelect.Items.Cast(Of String).Single(Function(t) t.Contains(" - 130s"))
@@ -177,6 +195,7 @@ Public Class LibraryTests
         Finally
             Directory.Delete(folder, True)
             File.Delete(title)
+            File.Delete(shortTitle)
         End Try
     End Sub
 End Class
