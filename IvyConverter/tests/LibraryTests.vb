@@ -144,8 +144,9 @@ Public Class LibraryTests
         Dim folder As String = Path.Combine(AppDir, "X:")
         Dim title As String = Path.Combine(Path.GetTempPath(), "ivy-dvd-" & Guid.NewGuid.ToString("N") & ".mpg")
         Dim shortTitle As String = title & "-short.mpg"
-        Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=130:size=352x288:rate=25 -f lavfi -i sine=duration=130 -target pal-dvd -s 352x288 -b:v 500k """ & title & """").WaitForExit()
-        Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=3:size=352x288:rate=25 -f lavfi -i sine=duration=3 -target pal-dvd -s 352x288 -b:v 500k """ & shortTitle & """").WaitForExit()
+        For Each made As KeyValuePair(Of String, Integer) In New Dictionary(Of String, Integer) From {{title, 130}, {shortTitle, 3}}
+            Process.Start("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=" & made.Value & ":size=352x288:rate=25 -f lavfi -i sine=duration=" & made.Value & " -target pal-dvd -s 352x288 -b:v 500k """ & made.Key & """").WaitForExit()
+        Next
         Dim author As New ProcessStartInfo("dvdauthor", "-o """ & folder & """ -t """ & title & """ -t """ & shortTitle & """") With {.UseShellExecute = False, .RedirectStandardError = True}
         author.EnvironmentVariables("VIDEO_FORMAT") = "PAL"
         Process.Start(author).StandardError.ReadToEnd()
